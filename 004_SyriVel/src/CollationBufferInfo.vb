@@ -1,0 +1,15 @@
+''' <summary>
+''' Type codes run from 0 to 7, and SIZE equals the number of codes.
+''' </summary>
+Public Class CollationBufferInfo
+    Public Shared SIZE = 8
+
+    Public Shared CONSONANT As Byte = 0
+    Public Shared SUB_SCRIPT1 As Byte = 1
+    Public Shared SUB_SCRIPT2 As Byte = 2
+    Public Shared CONSONANT_SHIFTER As Byte = 3
+    Public Shared VOWEL As Byte = 4
+    Public Shared VARIOUS_SIGN_1 As Byte = 5
+    Public Shared VARIOUS_SIGN_2 As Byte = 6
+    Public Shared OTHERS As Byte = 7
+End Class
