@@ -77,9 +77,9 @@ Public Class Form1
 
 
                     For j = 0 To rootlist(I).RootLanguage.Count - 1
-                        If strRootWord(cnt) <> rootlist(I).RootLanguage.Roots(j).Root Then
-                            If Trim(rootlist(I).RootLanguage.Roots(j).Root) <> "" Then
-                                strRootWord(cnt) = strRootWord(cnt) & prestr & rootlist(I).RootLanguage.Roots(j).Root & "  " & rootlist(I).RootLanguage.Roots(j).Description
+                        If strRootWord(cnt) <> rootlist(I).RootLanguage.Item(j).Root Then
+                            If Trim(rootlist(I).RootLanguage.Item(j).Root) <> "" Then
+                                strRootWord(cnt) = strRootWord(cnt) & prestr & rootlist(I).RootLanguage.Item(j).Root & "  " & rootlist(I).RootLanguage.Item(j).Description
                                 prestr = "; "
                             End If
                         End If
@@ -276,10 +276,10 @@ Public Class Form1
         ' For any other type, wordroots stays the instance created above and typedesp stays
         ' Nothing.
         If type = "grammar" Then
-            wordroots = objuser.GetWord(Trim(word), enmType.Grammars, Typetext)
+            wordroots = objuser.GetWord(Trim(word), enmType.Grammar, Typetext)
             typedesp = "ថ្នាក់ពាក្យ"
         ElseIf type = "root" Then
-            wordroots = objuser.GetWord(Trim(word), enmType.Roots, Typetext)
+            wordroots = objuser.GetWord(Trim(word), enmType.Root, Typetext)
             typedesp = "ប្រភពពាក្យ"
         End If
         If Not IsNothing(wordroots) Then
@@ -471,7 +471,7 @@ Public Class Form1
 
                     ' Roots are joined with "; ", and each root is separated from its description
                     ' by a space.
-                    pgword = pgword & prestr & wordDictionary(I).Roots.Roots(j).Root & " " & wordDictionary(I).Roots.Roots(j).Description
+                    pgword = pgword & prestr & wordDictionary(I).Roots.Item(j).Root & " " & wordDictionary(I).Roots.Item(j).Description
                     prestr = "; "
                 Next j
                 prestr = ""

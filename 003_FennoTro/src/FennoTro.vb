@@ -82,7 +82,7 @@ Public Class WordDefinition
     Public Sub Add(ByVal value As WD)
         Me.InnerList.Add(value)
     End Sub
-    Default Public ReadOnly Property Word(ByVal Index As Integer) As WD
+    Default Public ReadOnly Property Item(ByVal Index As Integer) As WD
         Get
             Return CType(Me.InnerList.Item(Index), WD)
         End Get
@@ -295,7 +295,7 @@ Public Class Roots
     ''' Returns a copy of the stored structure, so changing its fields does not change the entry
     ''' in the list.
     ''' </summary>
-    Default Public ReadOnly Property c(ByVal index As Integer) As RootBody
+    Default Public ReadOnly Property Item(ByVal index As Integer) As RootBody
         Get
             Return CType(Me.InnerList.Item(index), RootBody)
         End Get
@@ -331,7 +331,7 @@ Public Class WordDefinitionExample
     Public Sub Add(ByVal value As WDE)
         Me.InnerList.Add(value)
     End Sub
-    Default Public ReadOnly Property Word(ByVal Index As Integer) As WDE
+    Default Public ReadOnly Property Item(ByVal Index As Integer) As WDE
         Get
             Return CType(Me.InnerList.Item(Index), WDE)
         End Get

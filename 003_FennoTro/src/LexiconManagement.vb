@@ -40,25 +40,9 @@ Public Enum Word As Byte
     ALTSpell = 2
 End Enum
 
-Public Structure WordWID
-    Public Word As String
-    Public WID As Long
-End Structure
-
-Public Structure RootBody
-    Public Root As String
-    Public Description As String
-End Structure
-
 Public Structure STDefEx
     Public Definition As String
     Public Example As String
-End Structure
-
-Public Structure Gram
-    Public GID As Long
-    Public DID As Long
-    Public WID As Long
 End Structure
 
 Partial Public Class LexiconManagement

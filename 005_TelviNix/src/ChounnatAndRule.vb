@@ -270,4 +270,39 @@ Friend Partial Module ChounnatAndRule
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Same partition as placeMultiDimensionArray; the compared cells come back normalised.
+    ''' </summary>
+    Private Function placeMultiDimensionArrayWithNormalizedOutput(ByRef strArray(,) As String, ByVal i As Integer, ByVal j As Integer, ByRef k As Integer, ByVal colNum As Integer, ByVal rowSize As Integer, ByVal colSize As Integer, ByRef colEng As CalmeLor.CollationEngine)
+        Dim l As Integer
+
+        Try
+            l = i + 1
+            k = j
+
+            Do While l <= k
+                Do While colEng.collateStringWithNormalizedOutput(strArray(k, colNum), strArray(i, colNum)) = 1
+                    k = k - 1
+                Loop
+
+                Dim compVal As Byte = colEng.collateStringWithNormalizedOutput(strArray(l, colNum), strArray(i, colNum))
+
+                Do While (compVal = 0 OrElse compVal = 2) AndAlso l < rowSize
+                    l = l + 1
+                    If l < rowSize Then compVal = colEng.collateStringWithNormalizedOutput(strArray(l, colNum), strArray(i, colNum))
+                Loop
+
+                If l < k Then
+                    exchangeRow(strArray, l, k, rowSize, colSize)
+                    l = l + 1
+                    k = k - 1
+                End If
+            Loop
+
+            exchangeRow(strArray, i, k, rowSize, colSize)
+        Catch ex As Exception
+            Throw New Exception(ex.Message())
+        End Try
+    End Function
+
 End Module
