@@ -76,6 +76,9 @@ Public Class Engine
                     Case KhmerCharacterSet.SIGN_KHAN
                         Call detectCaseLAK(str, i, uniWithTypeArray)
 
+                    Case KhmerCharacterSet.PO
+                        Call detectCasePO(str, i, uniWithTypeArray)
+
                     Case Else
 
                         type = reader.getUnicodeType(AscW(str.Chars(i)))
