@@ -339,18 +339,18 @@ Module GeneralRule
             k = j
 
             While (L <= k)
-                While (colEng.collateGeneralRule(strArray(k, colNum), strArray(i, colNum)) = CalmeLor.EnumCollation.greater_than)
+                While (colEng.collateGeneralRuleWithNormalisedOutput(strArray(k, colNum), strArray(i, colNum)) = CalmeLor.EnumCollation.greater_than)
                     k -= 1
 
                 End While
 
-                comVal = colEng.collateGeneralRule(strArray(L, colNum), strArray(i, colNum))
+                comVal = colEng.collateGeneralRuleWithNormalisedOutput(strArray(L, colNum), strArray(i, colNum))
 
                 While ((comVal = CalmeLor.EnumCollation.less_than OrElse comVal = CalmeLor.EnumCollation.equal) AndAlso L < rowSize)
                     L += 1
 
                     If (L < rowSize) Then
-                        comVal = colEng.collateGeneralRule(strArray(L, colNum), strArray(i, colNum))
+                        comVal = colEng.collateGeneralRuleWithNormalisedOutput(strArray(L, colNum), strArray(i, colNum))
                     End If
                 End While
 

@@ -58,15 +58,15 @@ Public Class SortingEngine
 
                 Case RULE.CHOUNNAT_DICTIONARY
 
-                    ChounnatAndRule.sortMultiDimensionArray(strArray, colNum, colSize, rowSize, colEng)
+                    ChounnatAndRule.sortMultiDimensionArray(strArray, colNum, rowSize, colSize, colEng)
 
                 Case RULE.CHOUNNAT_RULE
 
-                    chounnatRule.sortMultiDimensionArray(strArray, colNum, colSize, rowSize, colEng)
+                    chounnatRule.sortMultiDimensionArray(strArray, colNum, rowSize, colSize, colEng)
 
                 Case RULE.PAN_RULE
 
-                    GeneralRule.sortMultiDimensionArray(strArray, colNum, colSize, rowSize, colEng)
+                    GeneralRule.sortMultiDimensionArray(strArray, colNum, rowSize, colSize, colEng)
 
                 Case Else
 
@@ -115,17 +115,16 @@ Public Class SortingEngine
             Select Case rule
                 Case RULE.CHOUNNAT_DICTIONARY
 
-                    ChounnatAndRule.sortMultiDimensionArrayWithNormalizedOutput(strArray, colNum, colSize, rowSize, colEng)
+                    ChounnatAndRule.sortMultiDimensionArrayWithNormalizedOutput(strArray, colNum, rowSize, colSize, colEng)
 
 
                 Case RULE.CHOUNNAT_RULE
 
 
-                    Call chounnatRule.sortMultiDimensionArrayWithNormalizedOutput(strArray, colNum, colSize, rowSize, colEng)
+                    Call chounnatRule.sortMultiDimensionArrayWithNormalizedOutput(strArray, colNum, rowSize, colSize, colEng)
 
                 Case RULE.PAN_RULE
-                    'rowsize and colsize are reversed because rows should be replaced by column and col replaced by rows
-                    Call GeneralRule.sortMultiDimensionArrayWithNormalizedOutput(strArray, colNum, colSize, rowSize, colEng)
+                    Call GeneralRule.sortMultiDimensionArrayWithNormalizedOutput(strArray, colNum, rowSize, colSize, colEng)
 
                 Case Else
                     Throw New Exception("The rule given to sort is invalid")
