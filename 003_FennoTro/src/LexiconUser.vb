@@ -1524,7 +1524,7 @@ Public Class LexiconUser
         Dim DataSet1 As New System.Data.DataSet
         Try
             ' Resolved against the current directory, not EXISTPath.
-            DataSet1.ReadXmlSchema("xmlschema.xsd")
+            DataSet1.ReadXmlSchema("TALRITEC_XMLSchema.xsd")
             DataSet1.ReadXml(Path)
             Return True
 
@@ -1536,7 +1536,7 @@ Public Class LexiconUser
         End Try
     End Function
     ''' <summary>
-    ''' Validates a file against XMLSchema.xsd and caches the outcome by path in Checked. Only a
+    ''' Validates a file against TALRITEC_XMLSchema.xsd and caches the outcome by path in Checked. Only a
     ''' cached True is returned without reading the file again. A cached False is validated again on
     ''' every call, so a corrected file can pass later. The key is the path string as given, so two
     ''' spellings of one path are cached apart.
@@ -1559,16 +1559,17 @@ Public Class LexiconUser
             Return True
         Else
             Try
-                Dim XSDSchemaCollection As New XmlSchemaCollection
+                ' XmlReaderSettings rather than XmlValidatingReader, which under Mono checks no
+                ' XSD schema at all.
+                Dim settings As New XmlReaderSettings
                 ' Also read from the current directory, not EXISTPath.
-                XSDSchemaCollection.Add(Nothing, New XmlTextReader("XMLSchema.xsd"))
-                Dim reader As New XmlValidatingReader(New XmlTextReader(Path))
-                reader.ValidationType = _
-                    ValidationType.Auto
+                settings.Schemas.Add(Nothing, New XmlTextReader("TALRITEC_XMLSchema.xsd"))
+                settings.ValidationType = _
+                    ValidationType.Schema
                 ' With no resolver, the reader does not fetch external DTDs, entities or schemas
                 ' referenced by the file.
-                reader.XmlResolver = Nothing
-                reader.Schemas.Add(XSDSchemaCollection)
+                settings.XmlResolver = Nothing
+                Dim reader As XmlReader = XmlReader.Create(New XmlTextReader(Path), settings)
                 ' Reading to the end is what runs the validation. With no ValidationEventHandler
                 ' attached, the first schema error throws and lands in the Catch.
                 While reader.Read()
