@@ -424,8 +424,10 @@ Public Class Form1
     ''' must already exist.
     ''' </summary>
     Sub WriteToHTML(ByVal content As String, ByVal path As String)
-        If Not System.IO.Directory.Exists("c:\Temp") Then
-            System.IO.Directory.CreateDirectory("c:\Temp")
+        ' Forward slashes: Mono's path mapping finds no folder named with a drive letter and
+        ' backslashes, though it reads and writes files there.
+        If Not System.IO.Directory.Exists("c:/Temp") Then
+            System.IO.Directory.CreateDirectory("c:/Temp")
         End If
         Dim writer As System.IO.StreamWriter
 
@@ -695,8 +697,8 @@ n1:
     Private Sub Form1_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         ' Removes the temporary result file on window close and on the Exit menu. The Exit
         ' button's End statement ends the process without raising this event.
-        If System.IO.File.Exists("c:\Temp\LexiconResult.html") = True Then
-            System.IO.File.Delete("c:\Temp\LexiconResult.html")
+        If System.IO.File.Exists("c:/Temp/LexiconResult.html") = True Then
+            System.IO.File.Delete("c:/Temp/LexiconResult.html")
         End If
 
     End Sub

@@ -29,12 +29,14 @@ Public MustInherit Class WorkingFolder
                 IO.File.Copy(Path.Combine(outputFolder, name), Path.Combine(folder, name))
             End If
         Next
+        ' The engines keep the data folder of their first instance: let that be the output folder.
+        Dim engines As New TelviNix.SortingEngine()
         Environment.CurrentDirectory = folder
         ' LexiconUser keeps the folder of its first instance; let this test's first one take its own.
         GetType(LexiconUser).GetField("EXISTPath", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, Nothing)
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overridable Sub Dispose() Implements IDisposable.Dispose
         Environment.CurrentDirectory = outputFolder
         Directory.Delete(folder, True)
     End Sub
