@@ -1,9 +1,8 @@
 ' Stand-in for Internet Explorer's ActiveX browser control (AxSHDocVw.AxWebBrowser), which is a
 ' renderer that cannot run here. It holds only the members the program calls: Navigate shows the
-' page's text so that a person can read it, and ExecWB's print command hands the shown page to a
-' print preview, since there is no printer.
+' page's text so that a person can read it, and ExecWB's print command draws the shown page on a
+' blank page and shows it in a window, since there is no printer.
 Imports System.Drawing
-Imports System.Drawing.Printing
 Imports System.Text.RegularExpressions
 
 Namespace SHDocVw
@@ -44,18 +43,25 @@ Namespace AxSHDocVw
             Text = System.Net.WebUtility.HtmlDecode(page).Trim()
         End Sub
 
+        ''' <summary>
+        ''' Print: draws the shown page on a white letter-size page (100 pixels an inch, margins of an
+        ''' inch) and shows it in a window titled "Print preview", which does not block the program.
+        ''' </summary>
         Public Sub ExecWB(ByVal command As SHDocVw.OLECMDID, ByVal options As SHDocVw.OLECMDEXECOPT)
             If command <> SHDocVw.OLECMDID.OLECMDID_PRINT Then Return
-            Dim document As New PrintDocument()
-            AddHandler document.PrintPage, AddressOf PrintShownPage
-            Using preview As New PrintPreviewDialog()
-                preview.Document = document
-                preview.ShowDialog()
+            Dim page As New Bitmap(850, 1100)
+            Using graphics As Graphics = Graphics.FromImage(page)
+                graphics.Clear(Color.White)
+                PrintShownPage(graphics, New Rectangle(100, 100, 650, 900))
             End Using
+            Dim preview As New Form()
+            preview.Text = "Print preview"
+            preview.Controls.Add(New PictureBox() With {.Image = page, .Dock = DockStyle.Fill, .SizeMode = PictureBoxSizeMode.Zoom})
+            preview.Show()
         End Sub
 
-        Private Sub PrintShownPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)
-            e.Graphics.DrawString(Text, Font, Brushes.Black, e.MarginBounds)
+        Private Sub PrintShownPage(ByVal graphics As Graphics, ByVal marginBounds As Rectangle)
+            graphics.DrawString(Text, Font, Brushes.Black, marginBounds)
         End Sub
 
         Public Sub BeginInit() Implements System.ComponentModel.ISupportInitialize.BeginInit

@@ -139,6 +139,21 @@ Public Class ProgramTests
     End Sub
 
     <Fact>
+    Public Sub PrintShowsThePrintedPage()
+        Dim window As Form1 = Search("ក*")
+        window.mnuprint.PerformClick()
+        Dim preview As Form = Application.OpenForms.Cast(Of Form)().Single(Function(f) f.Text = "Print preview")
+        Dim page As Drawing.Bitmap = preview.Controls.OfType(Of PictureBox)().Single().Image
+        Dim inked As Boolean = False
+        For y As Integer = 0 To page.Height - 1 Step 4
+            For x As Integer = 0 To page.Width - 1
+                inked = inked Or page.GetPixel(x, y).ToArgb() <> Drawing.Color.White.ToArgb()
+            Next
+        Next
+        Assert.True(inked)
+    End Sub
+
+    <Fact>
     Public Sub GlossaryShowsTheGlossaryPage()
         Dim window As Form1 = Search("ក*")
         window.btnGlossary.PerformClick()
