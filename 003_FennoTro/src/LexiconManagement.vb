@@ -318,8 +318,8 @@ Partial Public Class LexiconManagement
             Dim dr As DataRow
             Dim DID As Long = -1
             Dim WID As Long = GetWID(Word, Sound, ALTSpell)
-            ' A WID of -1 means the word was not found.
-            If WID = -1 Then Return False
+            ' Only a WID above 0 means the word was found: GetWID gives 0 when none matches.
+            If WID <= 0 Then Return False
             Select Case UpdateField
                 Case Information.Definition, Information.Example
                     ' THERE IS A PROBLEM HERE WE CAN HAVE MULTIPILE RECORDS WITH THE SAME INFORMATION BUT WITH DIFFERENT WID

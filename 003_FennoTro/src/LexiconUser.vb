@@ -90,10 +90,10 @@ Public Class LexiconUser
                             ' Guards the index + 1 lookup. The last row of the table always takes
                             ' the branch that writes definitions.
                             If index < Ds.Tables("tblWordGrammars").Rows.Count - 1 Then 'If it went not out of range
-                                ' When the next row has the same DID, this row only adds to the
-                                ' lists and nothing is written yet. The test looks at DID alone,
-                                ' not WID.
-                                If DID = Ds.Tables("tblWordGrammars").Rows(index + 1).Item("DID") Then 'if the next row belongs to same Definition then fill lists else fill subscruptions
+                                ' When the next row has the same DID and WID, this row only adds
+                                ' to the lists and nothing is written yet. Another DID or another
+                                ' WID ends the run.
+                                If DID = Ds.Tables("tblWordGrammars").Rows(index + 1).Item("DID") And WID = Ds.Tables("tblWordGrammars").Rows(index + 1).Item("WID") Then 'if the next row belongs to same Definition then fill lists else fill subscruptions
                                     'Checking Grammar
                                     For i = 0 To SubGrammars.Count - 1
                                         ' A GType repeated within one run is stored once.
@@ -659,6 +659,7 @@ Public Class LexiconUser
                         End If
                     Next
                 End If
+                SkipWord = False
             Next
             Return WordDef
         Catch ex As Exception
@@ -720,6 +721,7 @@ Public Class LexiconUser
                         End If
                     Next
                 End If
+                SkipWord = False
             Next
             Return WordDef
         Catch ex As Exception
@@ -783,6 +785,7 @@ Public Class LexiconUser
                         End If
                     Next
                 End If
+                SkipWord = False
             Next
             Return WordDef
         Catch ex As Exception
@@ -1562,18 +1565,21 @@ Public Class LexiconUser
                 ' XmlReaderSettings rather than XmlValidatingReader, which under Mono checks no
                 ' XSD schema at all.
                 Dim settings As New XmlReaderSettings
+                ' Using closes the schema's and the file's readers whether the file passes or not.
                 ' Also read from the current directory, not EXISTPath.
-                settings.Schemas.Add(Nothing, New XmlTextReader("TALRITEC_XMLSchema.xsd"))
-                settings.ValidationType = _
-                    ValidationType.Schema
-                ' With no resolver, the reader does not fetch external DTDs, entities or schemas
-                ' referenced by the file.
-                settings.XmlResolver = Nothing
-                Dim reader As XmlReader = XmlReader.Create(New XmlTextReader(Path), settings)
-                ' Reading to the end is what runs the validation. With no ValidationEventHandler
-                ' attached, the first schema error throws and lands in the Catch.
-                While reader.Read()
-                End While
+                Using SchemaReader As New XmlTextReader("TALRITEC_XMLSchema.xsd"), FileReader As New XmlTextReader(Path)
+                    settings.Schemas.Add(Nothing, SchemaReader)
+                    settings.ValidationType = _
+                        ValidationType.Schema
+                    ' With no resolver, the reader does not fetch external DTDs, entities or schemas
+                    ' referenced by the file.
+                    settings.XmlResolver = Nothing
+                    Dim reader As XmlReader = XmlReader.Create(FileReader, settings)
+                    ' Reading to the end is what runs the validation. With no ValidationEventHandler
+                    ' attached, the first schema error throws and lands in the Catch.
+                    While reader.Read()
+                    End While
+                End Using
                 Checked(Path) = True
                 Return True
 

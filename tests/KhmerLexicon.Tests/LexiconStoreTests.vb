@@ -38,7 +38,15 @@ Public Class LexiconStoreTests
 
     <Fact>
     Public Sub DictionaryAndDefinitionsReadBack()
-        WriteLexicon()
+        Dim lexicon As LexiconManagement = WriteLexicon()
+        ' Two words meaning "to eat", inserted one after the other: their link rows share a DID.
+        For Each word As String In {"ញ៉ាំ", "ស៊ី"}
+            lexicon.InsertWord(word, "", "")
+            lexicon.InsertWordInformation(word, "", "", VERB, "", "", "to eat", "")
+        Next
+        ' A second verb meaning of the first, linked after both.
+        lexicon.InsertWordInformation("ញ៉ាំ", "", "", VERB, "", "", "to dine", "")
+        lexicon.Save()
         Dim user As New LexiconUser()
         Dim entries As Dictionary = user.GetDictionary("ផ*")
         Assert.Equal(1, entries.Count)
@@ -47,7 +55,8 @@ Public Class LexiconStoreTests
         Assert.Equal("phkaa", entries(0).Sounds(0))
         Assert.Equal({NOUN, VERB}, entries(0).Grammars.Cast(Of String)())
         Assert.Equal("flower", entries(0).Definition)
-        Assert.Equal(2, user.GetDictionary("*").Count)
+        Assert.Equal(5, user.GetDictionary("*").Count)
+        Assert.Equal("to eat", user.GetDictionary("ញ៉ាំ")(0).Definition)
         Assert.Equal(PALI, user.GetDictionary(DHARMA)(0).Roots(0).Root)
 
         Dim definitionExample = user.GetDefinitionExample(FLOWER)
@@ -56,8 +65,7 @@ Public Class LexiconStoreTests
         Assert.Equal(DHARMA, user.GetDefinitionExample("*", enmType.Root, PALI)(0).Word)
         Assert.Equal("flower", user.GetDefinition(FLOWER)(0).Definition(0))
         Dim verbs = user.GetDefinition("*", enmType.Grammar, VERB)
-        Assert.Equal(1, verbs.Count)
-        Assert.Equal(FLOWER, verbs(0).Word)
+        Assert.Equal(FLOWER & " ញ៉ាំ ស៊ី", String.Join(" ", Enumerable.Range(0, verbs.Count).Select(Function(i) verbs(i).Word)))
         Assert.Equal("ផ្កាឈូក", user.GetExample(FLOWER)(0).Example(0))
         Assert.Equal(0, user.GetExample("*", enmType.Root, "none").Count)
     End Sub
@@ -87,6 +95,7 @@ Public Class LexiconStoreTests
         Assert.True(lexicon.UpdateWord(DHARMA, "thoa", "", Word.Sound, "thoam"))
         Assert.True(lexicon.UpdateWordInformation(DHARMA, "thoam", "", NOUN, PALI, "ធម្ម", "dharma", Information.Definition, "law"))
         Assert.True(lexicon.UpdateWordInformation(FLOWER, "phkaa", "ផ្ការ", VERB, "", "", "flower", Information.Grammar, "គុ."))
+        Assert.False(lexicon.UpdateWordInformation("ទឹក", "", "", NOUN, "", "", "water", Information.Grammar, VERB))
         lexicon.Save()
         Dim user As New LexiconUser()
         Assert.Equal("thoam", CType(user.GetSound(DHARMA), WordSounds)(0).Sound(0))
@@ -148,5 +157,8 @@ Public Class LexiconStoreTests
         Assert.True(user.ValidateFile("TALRITEC_XMLData.xml"))
         Assert.True(user.XMLValidateFile("TALRITEC_XMLData.xml"))
         Assert.False(user.XMLValidateFile("broken.xml"))
+        ' The validated files are free again: the data file opens for editing, the broken one is rewritten.
+        Dim lexicon As New LexiconManagement()
+        File.WriteAllText("broken.xml", "")
     End Sub
 End Class
