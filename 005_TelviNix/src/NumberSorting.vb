@@ -118,7 +118,9 @@ Module NumberSorting
 
         Try
             While (i < j)
-                placeMultiDimensionArray(strArray, i, j, Pin, colNum, rowSize, colSize, colEng, format)
+                If Not placeMultiDimensionArray(strArray, i, j, Pin, colNum, rowSize, colSize, colEng, format) Then
+                    Throw New Exception("Number sorting is not possible. There are some non-number elements.")
+                End If
                 If (j - Pin) > (Pin - i) Then
                     quickSortMultiDimensionArray(strArray, i, Pin - 1, colNum, rowSize, colSize, colEng, format)
                     i = Pin + 1

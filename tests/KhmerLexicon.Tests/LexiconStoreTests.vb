@@ -53,7 +53,7 @@ Public Class LexiconStoreTests
         Assert.Equal(FLOWER, entries(0).Word)
         Assert.Equal("ផ្ការ", entries(0).AltSpell)
         Assert.Equal("phkaa", entries(0).Sounds(0))
-        Assert.Equal({NOUN, VERB}, entries(0).Grammars.Cast(Of String)())
+        Assert.Equal(NOUN & " " & VERB, SortingTests.Joined(entries(0).Grammars))
         Assert.Equal("flower", entries(0).Definition)
         Assert.Equal(5, user.GetDictionary("*").Count)
         Assert.Equal("to eat", user.GetDictionary("ញ៉ាំ")(0).Definition)
@@ -74,12 +74,12 @@ Public Class LexiconStoreTests
     Public Sub WordsGrammarsRootsSpellingsAndSoundsReadBack()
         WriteLexicon()
         Dim user As New LexiconUser()
-        Assert.Equal({FLOWER, DHARMA}, user.GetWord("*", enmType.Grammar, NOUN).Cast(Of String)())
-        Assert.Equal({DHARMA}, user.GetWord("*", enmType.Root, PALI).Cast(Of String)())
+        Assert.Equal(FLOWER & " " & DHARMA, SortingTests.Joined(user.GetWord("*", enmType.Grammar, NOUN)))
+        Assert.Equal(DHARMA, SortingTests.Joined(user.GetWord("*", enmType.Root, PALI)))
         Assert.Equal("ផ្ការ", user.GetAltSpell(FLOWER)(0).AltSpell(0))
         Assert.Equal(FLOWER, user.GetAltSpell("*", enmType.Grammar, VERB)(0).Word)
         Assert.Equal("phkaa", CType(user.GetSound(FLOWER), WordSounds)(0).Sound(0))
-        Assert.Equal({NOUN, VERB}, user.GetGrammar(FLOWER)(0).Grammars.Cast(Of String)())
+        Assert.Equal(NOUN & " " & VERB, SortingTests.Joined(user.GetGrammar(FLOWER)(0).Grammars))
         Dim fromPali = user.GetGrammar("*", PALI)
         Assert.Equal(1, fromPali.Count)
         Assert.Equal(DHARMA, fromPali(0).Word)
@@ -100,7 +100,7 @@ Public Class LexiconStoreTests
         Dim user As New LexiconUser()
         Assert.Equal("thoam", CType(user.GetSound(DHARMA), WordSounds)(0).Sound(0))
         Assert.Equal("law", user.GetDefinition(DHARMA)(0).Definition(0))
-        Assert.Equal({NOUN, "គុ."}, user.GetGrammar(FLOWER)(0).Grammars.Cast(Of String)())
+        Assert.Equal(NOUN & " គុ.", SortingTests.Joined(user.GetGrammar(FLOWER)(0).Grammars))
     End Sub
 
     <Fact>

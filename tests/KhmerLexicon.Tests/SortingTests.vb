@@ -5,6 +5,14 @@ Public Class SortingTests
     Private ReadOnly engine As New SortingEngine()
     Private Const KHA As String = "ខ"
 
+    ''' <summary>
+    ''' Joins a list's items, or a table's cells row by row, into one string, so that Assert.Equal
+    ''' compares them ordinally: Mono's culture comparison takes any two Khmer strings as equal.
+    ''' </summary>
+    Friend Shared Function Joined(ByVal cells As IEnumerable) As String
+        Return String.Join(" ", cells.Cast(Of Object)())
+    End Function
+
     <Fact>
     Public Sub SortOrdersWordsByEachRule()
         Dim words() As String = {KHA, CollationTests.ROKKHA, CollationTests.KKA, CollationTests.RYY_BAMBOO, CollationTests.KAA}
@@ -33,12 +41,12 @@ Public Class SortingTests
         For Each rule As RULE In {RULE.CHOUNNAT_DICTIONARY, RULE.CHOUNNAT_RULE, RULE.PAN_RULE}
             Dim table(,) As String = {{KHA, "គ"}, {CollationTests.KAA, "ឃ"}, {"ក", "ក"}}
             engine.sortMultiDimensionArray(table, 0, 3, 2, rule)
-            Assert.Equal(New String(,) {{"ក", "ក"}, {CollationTests.KAA, "ឃ"}, {KHA, "គ"}}, table)
+            Assert.Equal(Joined(New String(,) {{"ក", "ក"}, {CollationTests.KAA, "ឃ"}, {KHA, "គ"}}), Joined(table))
             engine.sortMultiDimensionArray(table, 1, 3, 2, rule)
-            Assert.Equal(New String(,) {{"ក", "ក"}, {KHA, "គ"}, {CollationTests.KAA, "ឃ"}}, table)
+            Assert.Equal(Joined(New String(,) {{"ក", "ក"}, {KHA, "គ"}, {CollationTests.KAA, "ឃ"}}), Joined(table))
             Dim typed(,) As String = {{"ក" & ChrW(&H17B6) & ChrW(&H17D2) & "ស", "x"}, {"ក", "y"}, {KHA, "z"}}
             engine.sortMultiDimensionArrayWithNormalizedOutput(typed, 0, 3, 2, rule)
-            Assert.Equal(New String(,) {{"ក", "y"}, {"ក្សា", "x"}, {KHA, "z"}}, typed)
+            Assert.Equal(Joined(New String(,) {{"ក", "y"}, {"ក្សា", "x"}, {KHA, "z"}}), Joined(typed))
         Next
     End Sub
 
@@ -51,14 +59,17 @@ Public Class SortingTests
         Assert.Equal({"៩", "១២", "១.០០០"}, numbers)
         Dim table(,) As String = {{"ក", "១២"}, {"ខ", "៩"}, {"គ", "១.០០០"}}
         engine.sortNumberMultidimensionArray(table, 1, 3, 2, TelviNix.FORMAT.METRICSYSTEM)
-        Assert.Equal(New String(,) {{"ខ", "៩"}, {"ក", "១២"}, {"គ", "១.០០០"}}, table)
+        Assert.Equal(Joined(New String(,) {{"ខ", "៩"}, {"ក", "១២"}, {"គ", "១.០០០"}}), Joined(table))
         engine.sortNumberMultidimensionArray(table, 1, 3, 2, TelviNix.FORMAT.USSYSTEM)
-        Assert.Equal(New String(,) {{"គ", "១.០០០"}, {"ខ", "៩"}, {"ក", "១២"}}, table)
+        Assert.Equal(Joined(New String(,) {{"គ", "១.០០០"}, {"ខ", "៩"}, {"ក", "១២"}}), Joined(table))
     End Sub
 
     <Fact>
     Public Sub NonNumberStopsTheNumberSort()
         Dim refused = Assert.Throws(Of Exception)(Sub() engine.sortNumber({"១២", "ក", "៩"}))
+        Assert.StartsWith("Number sorting is not possible", refused.Message)
+        Dim table(,) As String = {{"r1", "៣"}, {"r2", "ខ"}, {"r3", "១"}}
+        refused = Assert.Throws(Of Exception)(Sub() engine.sortNumberMultidimensionArray(table, 1, 3, 2))
         Assert.StartsWith("Number sorting is not possible", refused.Message)
     End Sub
 
