@@ -673,8 +673,8 @@ n1:
     Private Sub mnusave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnusave.Click
 
         SFD.Filter = "HTML File*.html|*.html"
-        SFD.ShowDialog()
-        If Len(SFD.FileName) <> 0 Then
+        ' A cancelled dialog still holds the file chosen last time: write only on OK.
+        If SFD.ShowDialog() = DialogResult.OK And Len(SFD.FileName) <> 0 Then
             WriteToHTML(forsave, SFD.FileName)
             ' Save stays disabled until the Lexicon menu is opened again. mnulexicon_Click
             ' re-enables it while forsave is non-empty.

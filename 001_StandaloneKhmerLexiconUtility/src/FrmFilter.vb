@@ -2,6 +2,8 @@ Public Class FrmFilter
     Dim frm As New Form1
     Dim GType As New Collection
     Dim RType As New Collection
+    ' The option buttons set the show mode and type at once, so Cancel puts these back.
+    Dim oldshow As String = GlobalVar.show, oldtype As String = GlobalVar.type
 
     Public Sub New()
         MyBase.New()
@@ -30,6 +32,8 @@ Public Class FrmFilter
         GlobalVar.srtype = GlobalVar.srtype
         GlobalVar.sdif = GlobalVar.sdif
         GlobalVar.SExample = GlobalVar.SExample
+        GlobalVar.show = oldshow
+        GlobalVar.type = oldtype
         Me.Close()
     End Sub
 
@@ -59,6 +63,8 @@ Public Class FrmFilter
     End Sub
 
     Public Sub ShowCheck(ByVal sender As Object, ByVal e As System.EventArgs) Handles Rshowrg.CheckedChanged, Rshowtype.CheckedChanged
+        ' Unchecking a mode raises this too: only the checked one sets the mode.
+        If Not sender.Checked Then Exit Sub
         ' This call is late-bound and relies on the control Name set in InitializeComponent.
         Select Case sender.name
             Case "Rshowrg"
@@ -80,6 +86,7 @@ Public Class FrmFilter
     End Sub
 
     Private Sub RadioButton1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton1.CheckedChanged
+        If Not RadioButton1.Checked Then Exit Sub
         cbotype.Items.Clear()
         ' The path is relative, so it resolves against the current working directory.
         Readfromfile("LE_Data\Gtype.dat")
@@ -89,6 +96,7 @@ Public Class FrmFilter
     End Sub
 
     Private Sub RadioButton2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadioButton2.CheckedChanged
+        If Not RadioButton2.Checked Then Exit Sub
         cbotype.Items.Clear()
         Readfromfile("LE_Data\Rtype.dat")
         cbotype.SelectedIndex = 0
@@ -111,7 +119,7 @@ Public Class FrmFilter
                 RadioButton1.Checked = False
                 RadioButton2.Checked = False
             End If
-            cbotype.SelectedText = GlobalVar.typetext
+            cbotype.SelectedItem = GlobalVar.typetext
         ElseIf GlobalVar.show = "showtype" Then
             Rshowrg.Checked = False
             Rshowtype.Checked = True
@@ -129,8 +137,8 @@ Public Class FrmFilter
         chrtype.Checked = False
         chdif.Checked = False
         chex.Checked = False
-        ' Unchecking a checked RadioButton1 or RadioButton2 still raises its handler, which
-        ' reloads cbotype and sets GlobalVar.type.
+        ' Unchecking RadioButton1 or RadioButton2 raises its handler, which leaves cbotype and
+        ' GlobalVar.type as they are.
         RadioButton1.Checked = False
         RadioButton2.Checked = False
 

@@ -115,14 +115,28 @@ Public Class ProgramTests
         filter.Show()
         filter.Rshowrg.Checked = True
         filter.RadioButton1.Checked = True
-        Assert.Equal(LexiconStoreTests.NOUN, filter.cbotype.Text)
-        filter.btnok.PerformClick()
+        filter.btncancel.PerformClick()
         Dim window As Form1 = Search("*")
-        Assert.Equal(COUNT_LABEL & "5", window.stwordcount.Text)
+        Assert.Contains("meaning of កាល", ResultPage(), StringComparison.Ordinal)
 
         filter = New FrmFilter()
         filter.Show()
         filter.Rshowrg.Checked = True
+        filter.RadioButton1.Checked = True
+        Assert.Equal(LexiconStoreTests.NOUN, filter.cbotype.Text)
+        filter.btnok.PerformClick()
+        window.btnsearch.PerformClick()
+        Assert.Equal(COUNT_LABEL & "5", window.stwordcount.Text)
+
+        ' Reopened, the filter shows the type chosen last.
+        filter = New FrmFilter()
+        filter.Show()
+        filter.cbotype.SelectedItem = LexiconStoreTests.VERB
+        filter.btnok.PerformClick()
+        filter = New FrmFilter()
+        filter.Show()
+        Assert.Equal(LexiconStoreTests.VERB, filter.cbotype.Text)
+        filter.RadioButton2.Checked = True
         filter.RadioButton2.Checked = True
         Assert.Equal(LexiconStoreTests.PALI, filter.cbotype.Text)
         filter.btnok.PerformClick()
@@ -135,6 +149,19 @@ Public Class ProgramTests
     Public Sub ResultIsWrittenToAChosenPath()
         Dim window As Form1 = Search("ក*")
         window.WriteToHTML(ResultPage(), "saved.html")
+        AssertInOrder(File.ReadAllText("saved.html"), "កង", "កាល", "ក្បាល")
+
+        ' Save Result again after another search, and cancel the dialog, which still names the file.
+        window.SFD.FileName = "saved.html"
+        window.txtword.Text = "ក្ប*"
+        window.btnsearch.PerformClick()
+        Dim cancel As New Timer() With {.Interval = 200}
+        AddHandler cancel.Tick, Sub()
+                                    cancel.Stop()
+                                    Application.OpenForms.Cast(Of Form)().Last().DialogResult = DialogResult.Cancel
+                                End Sub
+        cancel.Start()
+        window.mnusave.PerformClick()
         AssertInOrder(File.ReadAllText("saved.html"), "កង", "កាល", "ក្បាល")
     End Sub
 
