@@ -27,21 +27,24 @@ Public MustInherit Class Lexicon
             myDataSet.ReadXmlSchema(XMLPath + XMLSchema)
 
             If File.Exists(XMLPath + XMLData) Then
-                Dim myFileStream As New System.IO.FileStream(XMLPath + XMLData, FileMode.Open)
-                myDataSet.ReadXml(myFileStream)
-                myFileStream.Close()
+                Using myFileStream As New System.IO.FileStream(XMLPath + XMLData, FileMode.Open)
+                    myDataSet.ReadXml(myFileStream)
+                    myFileStream.Close()
+                End Using
             Else
                 ' With no data file yet, the empty schema-shaped DataSet is written out so a file
                 ' exists on disk, then read back so the DataSet state matches that file.
-                Dim myFileStream As New System.IO.FileStream(XMLPath + XMLData, FileMode.Create)
-                ' Written as UTF-8 so non-ASCII words and pronunciations survive the round trip.
-                Dim myXMLTextWriter As New XmlTextWriter(myFileStream, Encoding.UTF8)
-                myDataSet.WriteXml(myXMLTextWriter)
-                myXMLTextWriter.Close()
-                myFileStream.Close()
-                myFileStream = New System.IO.FileStream(XMLPath + XMLData, FileMode.Open)
-                myDataSet.ReadXml(myFileStream)
-                myFileStream.Close()
+                Using myFileStream As New System.IO.FileStream(XMLPath + XMLData, FileMode.Create)
+                    ' Written as UTF-8 so non-ASCII words and pronunciations survive the round trip.
+                    Dim myXMLTextWriter As New XmlTextWriter(myFileStream, Encoding.UTF8)
+                    myDataSet.WriteXml(myXMLTextWriter)
+                    myXMLTextWriter.Close()
+                    myFileStream.Close()
+                End Using
+                Using myFileStream As New System.IO.FileStream(XMLPath + XMLData, FileMode.Open)
+                    myDataSet.ReadXml(myFileStream)
+                    myFileStream.Close()
+                End Using
             End If
         Else
             MsgBox("XML Schema not exist in the system.")
@@ -161,9 +164,7 @@ Public MustInherit Class Lexicon
         Try
             For Each DRow As DataRow In myDataSet.Tables("tblDefinitions").Rows
                 If DRow("Definition") = Definition And DRow("Example") = Example Then
-                    ' DID is narrowed to Integer here, so a DID above 2147483647 raises an
-                    ' overflow and this overload returns -1 instead of the ID.
-                    GetDID = CInt(CLng(DRow("DID")))
+                    GetDID = DRow("DID")
                     Exit For
                 End If
             Next

@@ -59,13 +59,14 @@ Partial Public Class LexiconManagement
     ''' </summary>
     Public Function Save() As Boolean
         Try
-            Dim fs As New FileStream(XMLPath & XMLData, FileMode.Create)                 ' creates a new xml file
-            Dim xw As New XmlTextWriter(fs, System.Text.Encoding.UTF8)
-            myDataSet.WriteXml(xw)                                   ' Writs the xml data to the xml file  
-            ' The writer is closed first so its buffered XML reaches the stream;
-            ' XmlTextWriter.Close also closes the stream under it.
-            xw.Close()
-            fs.Close()
+            Using fs As New FileStream(XMLPath & XMLData, FileMode.Create)                 ' creates a new xml file
+                Dim xw As New XmlTextWriter(fs, System.Text.Encoding.UTF8)
+                myDataSet.WriteXml(xw)                                   ' Writs the xml data to the xml file  
+                ' The writer is closed first so its buffered XML reaches the stream;
+                ' XmlTextWriter.Close also closes the stream under it.
+                xw.Close()
+                fs.Close()
+            End Using
             GC.Collect()
             Return True
         Catch e As System.Exception
@@ -80,11 +81,12 @@ Partial Public Class LexiconManagement
     ''' </summary>
     Public Function SaveAs(ByVal FileName As String) As Boolean
         Try
-            Dim fs As New FileStream(FileName, FileMode.Create)                 ' creates a new xml file
-            Dim xw As New XmlTextWriter(fs, System.Text.Encoding.UTF8)
-            myDataSet.WriteXml(xw)                                   ' Writs the xml data to the xml file  
-            xw.Close()
-            fs.Close()
+            Using fs As New FileStream(FileName, FileMode.Create)                 ' creates a new xml file
+                Dim xw As New XmlTextWriter(fs, System.Text.Encoding.UTF8)
+                myDataSet.WriteXml(xw)                                   ' Writs the xml data to the xml file  
+                xw.Close()
+                fs.Close()
+            End Using
             GC.Collect()
             Return True
         Catch e As System.Exception
@@ -99,11 +101,12 @@ Partial Public Class LexiconManagement
     ''' </summary>
     Public Function Close() As Boolean
         Try
-            Dim fs As New FileStream(XMLPath & XMLData, FileMode.Create)                 ' creates a new xml file
-            Dim xw As New XmlTextWriter(fs, System.Text.Encoding.UTF8)
-            myDataSet.WriteXml(xw)                                   ' Writs the xml data to the xml file  
-            xw.Close()
-            fs.Close()
+            Using fs As New FileStream(XMLPath & XMLData, FileMode.Create)                 ' creates a new xml file
+                Dim xw As New XmlTextWriter(fs, System.Text.Encoding.UTF8)
+                myDataSet.WriteXml(xw)                                   ' Writs the xml data to the xml file  
+                xw.Close()
+                fs.Close()
+            End Using
             myDataSet.Clear()
             GC.Collect()
             Return True

@@ -993,7 +993,7 @@ Public Class LexiconUser
     ''' <returns>Word, Alternative spellings</returns>
     ''' <remarks></remarks>
     Public Function GetAltSpell(ByVal pWord As String) As WordAltSpell
-        ' The Catch below is empty, so a failure returns Nothing without any message.
+        ' A failure shows its message and returns Nothing.
         Try
             Dim Found As Boolean
             Dim i As Integer
@@ -1025,6 +1025,7 @@ Public Class LexiconUser
             Next
             Return AltSpellList
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Function
 
@@ -1483,6 +1484,7 @@ Public Class LexiconUser
             Next
             Return WordEx
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Function
 

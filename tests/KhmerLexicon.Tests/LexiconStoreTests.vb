@@ -42,10 +42,10 @@ Public Class LexiconStoreTests
         ' Two words meaning "to eat", inserted one after the other: their link rows share a DID.
         For Each word As String In {"ញ៉ាំ", "ស៊ី"}
             lexicon.InsertWord(word, "", "")
-            lexicon.InsertWordInformation(word, "", "", VERB, "", "", "to eat", "")
+            lexicon.InsertWordInformation(word, "", "", VERB, PALI, "ធម្ម", "to eat", "")
         Next
         ' A second verb meaning of the first, linked after both.
-        lexicon.InsertWordInformation("ញ៉ាំ", "", "", VERB, "", "", "to dine", "")
+        lexicon.InsertWordInformation("ញ៉ាំ", "", "", VERB, PALI, "ធម្ម", "to dine", "")
         lexicon.Save()
         Dim user As New LexiconUser()
         Dim entries As Dictionary = user.GetDictionary("ផ*")
@@ -64,8 +64,10 @@ Public Class LexiconStoreTests
         Assert.Equal("ផ្កាឈូក", definitionExample(0).DefinitionExample(0).Example)
         Assert.Equal(DHARMA, user.GetDefinitionExample("*", enmType.Root, PALI)(0).Word)
         Assert.Equal("flower", user.GetDefinition(FLOWER)(0).Definition(0))
-        Dim verbs = user.GetDefinition("*", enmType.Grammar, VERB)
-        Assert.Equal(FLOWER & " ញ៉ាំ ស៊ី", String.Join(" ", Enumerable.Range(0, verbs.Count).Select(Function(i) verbs(i).Word)))
+        Dim words = Function(found As WordDefinition) String.Join(" ", Enumerable.Range(0, found.Count).Select(Function(i) found(i).Word))
+        Assert.Equal(FLOWER & " ញ៉ាំ ស៊ី", words(user.GetDefinition("*", enmType.Grammar, VERB)))
+        Assert.Equal(DHARMA & " ញ៉ាំ ស៊ី", words(user.GetDefinition("*", enmType.Root, PALI)))
+        Assert.Equal(DHARMA & " ញ៉ាំ ស៊ី", words(user.GetDefinition("*", enmType.RootDescripton, "ធម្ម")))
         Assert.Equal("ផ្កាឈូក", user.GetExample(FLOWER)(0).Example(0))
         Assert.Equal(0, user.GetExample("*", enmType.Root, "none").Count)
     End Sub
