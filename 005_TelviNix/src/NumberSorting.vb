@@ -57,12 +57,15 @@ Module NumberSorting
                 While (colEng.collateNumber(strArray(k), strArray(i), format) = CalmeLor.EnumCollation.greater_than)
                     k -= 1
                 End While
+                If (colEng.collateNumber(strArray(k), strArray(i), format) = CalmeLor.EnumCollation.non_number_present) Then
+                    Throw New Exception("Number sorting is not possible. There are some non-number elements.")
+                End If
 
                 comVal = colEng.collateNumber(strArray(L), strArray(i), format)
 
-                ' The first comparison at L is tested for a non-number. The exception stops the
-                ' whole sort and keeps the swaps already made, so the array may come back partly
-                ' reordered.
+                ' Where either scan stops, and at each step from L, a non-number is tested for. The
+                ' exception stops the whole sort and keeps the swaps already made, so the array may
+                ' come back partly reordered.
                 If (comVal = CalmeLor.EnumCollation.non_number_present) Then
                     Throw New Exception("Number sorting is not possible. There are some non-number elements.")
                 Else
@@ -74,6 +77,9 @@ Module NumberSorting
 
                         If (L < strArray.Length) Then
                             comVal = colEng.collateNumber(strArray(L), strArray(i), format)
+                            If (comVal = CalmeLor.EnumCollation.non_number_present) Then
+                                Throw New Exception("Number sorting is not possible. There are some non-number elements.")
+                            End If
                         End If
                     End While
                 End If

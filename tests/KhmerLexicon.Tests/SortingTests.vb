@@ -68,6 +68,12 @@ Public Class SortingTests
     Public Sub NonNumberStopsTheNumberSort()
         Dim refused = Assert.Throws(Of Exception)(Sub() engine.sortNumber({"១២", "ក", "៩"}))
         Assert.StartsWith("Number sorting is not possible", refused.Message)
+        ' Here the scan from the left meets the non-number after a number, and then the scan from
+        ' the right meets it first.
+        refused = Assert.Throws(Of Exception)(Sub() engine.sortNumber({"២", "១", "ក", "០"}))
+        Assert.StartsWith("Number sorting is not possible", refused.Message)
+        refused = Assert.Throws(Of Exception)(Sub() engine.sortNumber({"៥", "៩", "ក"}))
+        Assert.StartsWith("Number sorting is not possible", refused.Message)
         Dim table(,) As String = {{"r1", "៣"}, {"r2", "ខ"}, {"r3", "១"}}
         refused = Assert.Throws(Of Exception)(Sub() engine.sortNumberMultidimensionArray(table, 1, 3, 2))
         Assert.StartsWith("Number sorting is not possible", refused.Message)
