@@ -31,36 +31,37 @@ Public Class CHOUNNAT
 
             If checkHeader(filename) Then
                 Dim value As Integer
-                Dim inputStream As StreamReader = File.OpenText(filename)
-                line = ""
-                ' Each line is number, tab, word, optionally followed by another tab and more
-                ' columns; a line without a tab makes Substring throw.
-                Do
-                    line = inputStream.ReadLine()
-                    If line <> "" Then
-                        If line.Substring(0, 1) <> "#" Then
+                Using inputStream As StreamReader = File.OpenText(filename)
+                    line = ""
+                    ' Each line is number, tab, word, optionally followed by another tab and more
+                    ' columns; a line without a tab makes Substring throw.
+                    Do
+                        line = inputStream.ReadLine()
+                        If line <> "" Then
+                            If line.Substring(0, 1) <> "#" Then
 
-                            line = Trim(line)
-                            index1 = line.IndexOf(vbTab, 0)
-                            value = CInt(line.Substring(0, index1))
-                            index1 = index1 + 1
-                            index2 = line.IndexOf(vbTab, index1)
+                                line = Trim(line)
+                                index1 = line.IndexOf(vbTab, 0)
+                                value = CInt(line.Substring(0, index1))
+                                index1 = index1 + 1
+                                index2 = line.IndexOf(vbTab, index1)
 
-                            If index2 = -1 Then index2 = line.Length
-                            columnName = line.Substring(index1, index2 - index1)
-                            ' A repeated word keeps its first number; the later one only shows a
-                            ' message box, which blocks until dismissed.
-                            If Not wordList.ContainsKey(columnName) Then
-                                wordList.Add(columnName, value)
-                            Else
-                                MsgBox("Key collision " & wordList(columnName) & "\\" & value, MsgBoxStyle.Information, "Northwind Labs...")
+                                If index2 = -1 Then index2 = line.Length
+                                columnName = line.Substring(index1, index2 - index1)
+                                ' A repeated word keeps its first number; the later one only shows a
+                                ' message box, which blocks until dismissed.
+                                If Not wordList.ContainsKey(columnName) Then
+                                    wordList.Add(columnName, value)
+                                Else
+                                    MsgBox("Key collision " & wordList(columnName) & "\\" & value, MsgBoxStyle.Information, "Northwind Labs...")
+                                End If
+
                             End If
-
                         End If
-                    End If
 
-                Loop Until line Is Nothing
-                inputStream.Close()
+                    Loop Until line Is Nothing
+                    inputStream.Close()
+                End Using
             Else
                 Throw New Exception("NOT TALRITEC FILE : The file < " & filename & "> might have been changed. Please check again!!!")
             End If
@@ -112,28 +113,29 @@ Public Class CHOUNNAT
 
         Try
 
-            Dim inputStream As StreamReader = File.OpenText(fileName)
+            Using inputStream As StreamReader = File.OpenText(fileName)
 
-            Do
-                line = inputStream.ReadLine()
+                Do
+                    line = inputStream.ReadLine()
+                    If line <> Nothing Then
+                        If line <> "" Then
+                            If line.Trim = "# Author : PAN Localization Cambodia" Then
+                                Exit Do
+                            End If
+                        End If
+                    End If
+
+                Loop Until line Is Nothing
+
                 If line <> Nothing Then
                     If line <> "" Then
                         If line.Trim = "# Author : PAN Localization Cambodia" Then
-                            Exit Do
+                            Return True
                         End If
                     End If
                 End If
-
-            Loop Until line Is Nothing
-
-            If line <> Nothing Then
-                If line <> "" Then
-                    If line.Trim = "# Author : PAN Localization Cambodia" Then
-                        Return True
-                    End If
-                End If
-            End If
-            Return False
+                Return False
+            End Using
 
         Catch ex As Exception
             Throw (New Exception(ex.Message))

@@ -1,7 +1,8 @@
 Public Class CollationElement
     Public level1 As Byte
-    Public level2 As Short
-    Public Sub New(ByVal l1 As Byte, ByVal l2 As Short)
+    ' An Integer, since characters outside the tables take their UTF-16 code, up to 65535.
+    Public level2 As Integer
+    Public Sub New(ByVal l1 As Byte, ByVal l2 As Integer)
         level1 = l1
         level2 = l2
     End Sub

@@ -24,53 +24,54 @@ Public Class CollationElementDictionary
             If checkHeader(filename) Then
                 Dim key, strSeq As String
                 Dim value() As CollationElement
-                Dim inputStream As StreamReader = File.OpenText(filename)
+                Using inputStream As StreamReader = File.OpenText(filename)
 
-                line = ""
+                    line = ""
 
-                ' Lines starting with '#' and empty lines are skipped. A one-character key is
-                ' followed by a tab; a two-character key by one separator, so its weights start at
-                ' index 3.
-                Do
-                    line = inputStream.ReadLine()
-                    If line <> "" Then
-                        If line.Substring(0, 1) <> "#" Then
-                            line = Trim(line)
-                            key = line.Substring(0, Constant.KEY_LENGTH)
-                            If key.Chars(1) = vbTab Then
-                                strSeq = line.Substring(2, line.Length - 2)
-                                key = key.Substring(0, Constant.KEY_LENGTH - 1)
-                            Else
-                                strSeq = line.Substring(3, line.Length - 3)
-                            End If
-                            ' Weights are level1.level2 pairs separated by ';'; for example
-                            ' "12.5;0.3" gives (12,5) and (0,3).
-                            value = getSequencesFromString(strSeq)
-                            ' Keys Z, S and T are stored as U+200D, a space and the three-space
-                            ' string below, never as the letters themselves. A repeated Z, S or T
-                            ' line makes Add throw.
-                            If (key = "Z" Or key = "S" Or key = "T") Then
-                                If key = "S" Then
-                                    collationElements.Add(" ", value)
+                    ' Lines starting with '#' and empty lines are skipped. A one-character key is
+                    ' followed by a tab; a two-character key by one separator, so its weights start at
+                    ' index 3.
+                    Do
+                        line = inputStream.ReadLine()
+                        If line <> "" Then
+                            If line.Substring(0, 1) <> "#" Then
+                                line = Trim(line)
+                                key = line.Substring(0, Constant.KEY_LENGTH)
+                                If key.Chars(1) = vbTab Then
+                                    strSeq = line.Substring(2, line.Length - 2)
+                                    key = key.Substring(0, Constant.KEY_LENGTH - 1)
+                                Else
+                                    strSeq = line.Substring(3, line.Length - 3)
                                 End If
-                                If key = "Z" Then
-                                    collationElements.Add(CStr(ChrW(8205)), value)
-                                End If
-                                If key = "T" Then
-                                    collationElements.Add("   ", value)
-                                End If
-                            Else
-                                ' For other keys the first line wins and later duplicates are
-                                ' ignored.
-                                If Not collationElements.ContainsKey(key) Then
-                                    collationElements.Add(key, value)
+                                ' Weights are level1.level2 pairs separated by ';'; for example
+                                ' "12.5;0.3" gives (12,5) and (0,3).
+                                value = getSequencesFromString(strSeq)
+                                ' Keys Z, S and T are stored as U+200D, a space and the three-space
+                                ' string below, never as the letters themselves. A repeated Z, S or T
+                                ' line makes Add throw.
+                                If (key = "Z" Or key = "S" Or key = "T") Then
+                                    If key = "S" Then
+                                        collationElements.Add(" ", value)
+                                    End If
+                                    If key = "Z" Then
+                                        collationElements.Add(CStr(ChrW(8205)), value)
+                                    End If
+                                    If key = "T" Then
+                                        collationElements.Add("   ", value)
+                                    End If
+                                Else
+                                    ' For other keys the first line wins and later duplicates are
+                                    ' ignored.
+                                    If Not collationElements.ContainsKey(key) Then
+                                        collationElements.Add(key, value)
+                                    End If
                                 End If
                             End If
                         End If
-                    End If
-                    value = Nothing
-                Loop Until line Is Nothing
-                inputStream.Close()
+                        value = Nothing
+                    Loop Until line Is Nothing
+                    inputStream.Close()
+                End Using
             Else
                 Throw New Exception("NOT TALRITEC FILE : The file < " & filename & "> might have been changed. Please check again!!!")
             End If
@@ -157,27 +158,28 @@ Public Class CollationElementDictionary
 
         Try
 
-            Dim inputStream As StreamReader = File.OpenText(fileName)
+            Using inputStream As StreamReader = File.OpenText(fileName)
 
-            Do
-                line = inputStream.ReadLine()
+                Do
+                    line = inputStream.ReadLine()
+                    If line <> Nothing Then
+                        If line <> "" Then
+                            If line.Trim = "# Author : PAN Localization Cambodia" Then
+                                Exit Do
+                            End If
+                        End If
+                    End If
+                Loop Until line Is Nothing
+
                 If line <> Nothing Then
                     If line <> "" Then
                         If line.Trim = "# Author : PAN Localization Cambodia" Then
-                            Exit Do
+                            Return True
                         End If
                     End If
                 End If
-            Loop Until line Is Nothing
-
-            If line <> Nothing Then
-                If line <> "" Then
-                    If line.Trim = "# Author : PAN Localization Cambodia" Then
-                        Return True
-                    End If
-                End If
-            End If
-            Return False
+                Return False
+            End Using
 
         Catch ex As Exception
             Throw (New Exception(ex.Message))

@@ -2,7 +2,7 @@ Imports SyriVel
 
 ''' <summary>
 ''' All collate methods return 0 for equal, 1 when str1 sorts after str2 and 2 when before; two
-''' Nothing arguments return 0.
+''' arguments that are Nothing or empty return 0.
 ''' </summary>
 Public Class CollationEngine
 
@@ -47,9 +47,9 @@ Public Class CollationEngine
     Public Function collateNumber(ByVal str1 As String, ByVal str2 As String, ByVal format As FORMAT) As Byte
         Try
             Dim numberCollation As NumberCollation = New NumberCollation()
-            ' The = tests below also match an empty string, so an empty str1 returns 2 without
-            ' looking at str2.
-            If (str1 Is Nothing) And (str2 Is Nothing) Then Return 0
+            ' The = tests below also match an empty string, so an empty str1 returns 2 when str2
+            ' holds text.
+            If (str1 = Nothing) And (str2 = Nothing) Then Return 0
             If str1 = Nothing Then Return 2
             If str2 = Nothing Then Return 1
             ' Returns 4 when either string holds anything but Khmer digits, '.', ',', '-' or '+'.
@@ -64,7 +64,7 @@ Public Class CollationEngine
     Public Function collateString(ByVal str1 As String, ByVal str2 As String) As Byte
         Try
 
-            If (str1 Is Nothing) And (str2 Is Nothing) Then Return 0
+            If (str1 = Nothing) And (str2 = Nothing) Then Return 0
             If str1 = Nothing Then Return 2
             If str2 = Nothing Then Return 1
 
@@ -92,7 +92,7 @@ Public Class CollationEngine
     Public Function collateStringWithNormalizedOutput(ByRef str1 As String, ByRef str2 As String) As Byte
         Try
 
-            If (str1 Is Nothing) And (str2 Is Nothing) Then Return 0
+            If (str1 = Nothing) And (str2 = Nothing) Then Return 0
             If str1 = Nothing Then Return 2
             If str2 = Nothing Then Return 1
 
@@ -116,7 +116,7 @@ Public Class CollationEngine
 
         Try
 
-            If (str1 Is Nothing) And (str2 Is Nothing) Then Return 0
+            If (str1 = Nothing) And (str2 = Nothing) Then Return 0
             If str1 = Nothing Then Return 2
             If str2 = Nothing Then Return 1
 
@@ -138,7 +138,7 @@ Public Class CollationEngine
 
         Try
 
-            If (str1 Is Nothing) And (str2 Is Nothing) Then Return 0
+            If (str1 = Nothing) And (str2 = Nothing) Then Return 0
             If str1 = Nothing Then Return 2
             If str2 = Nothing Then Return 1
 
@@ -161,7 +161,7 @@ Public Class CollationEngine
 
         Try
 
-            If (str1 Is Nothing) And (str2 Is Nothing) Then Return 0
+            If (str1 = Nothing) And (str2 = Nothing) Then Return 0
             If str1 = Nothing Then Return 2
             If str2 = Nothing Then Return 1
 
@@ -183,7 +183,7 @@ Public Class CollationEngine
 
         Try
 
-            If (str1 Is Nothing) And (str2 Is Nothing) Then Return 0
+            If (str1 = Nothing) And (str2 = Nothing) Then Return 0
             If str1 = Nothing Then Return 2
             If str2 = Nothing Then Return 1
 

@@ -29,6 +29,13 @@ Public Class CollationTests
     End Sub
 
     <Fact>
+    Public Sub CharactersOutsideTheTablesOrderByCodePoint()
+        ' Fullwidth A and B, whose codes are above the range of a Short.
+        Assert.Equal(CByte(2), engine.collateString(ChrW(&HFF21), ChrW(&HFF22)))
+        Assert.Equal(CByte(1), engine.collateGeneralRule(ChrW(&HFF22), ChrW(&HFF21)))
+    End Sub
+
+    <Fact>
     Public Sub ChounnatAndPanTablesOrderASubscriptDifferently()
         Assert.Equal(CByte(1), engine.collateChounnatRule(KKA, KAA))
         Assert.Equal(CByte(2), engine.collateGeneralRule(KKA, KAA))
