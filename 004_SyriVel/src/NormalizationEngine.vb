@@ -366,11 +366,11 @@ Public Class NormalizationEngine
 
                 Do
                     line = fin.ReadLine
-                    ' A blank line is skipped. So is the Nothing returned at end of file, because
-                    ' VB compares Nothing equal to "".
-                    If line <> "" Then
+                    ' A blank line is skipped, also one of spaces. So is the Nothing returned at end
+                    ' of file, because VB compares Nothing equal to "".
+                    If Trim(line) <> "" Then
                         ' Lines starting with '#' are comments and do not count as rows.
-                        If line.Substring(0, 1) <> "#" Then
+                        If Trim(line).Substring(0, 1) <> "#" Then
                             line = Trim(line)
                             For c = 0 To TerminatorGraphInfo.SIZE - 1
                                 ' Flags sit at every second character, e.g. "1 0 1 ..." gives flag
@@ -392,6 +392,8 @@ Public Class NormalizationEngine
             End If
         Catch ex As Exception
             Throw New Exception(ex.Message)
+        Finally
+            If fin IsNot Nothing Then fin.Close()
         End Try
     End Sub
 

@@ -31,10 +31,9 @@ Public Class ReaderEngine
                 ' read file
                 Do
                     strLine = sr.ReadLine
-                    If strLine <> "" Then
-                        ' The "#" test runs before Trim, so an indented "#" line is parsed as
-                        ' data.
-                        If strLine.Substring(0, 1) <> "#" Then
+                    ' Blank and "#" lines are skipped, also when indented.
+                    If Trim(strLine) <> "" Then
+                        If Trim(strLine).Substring(0, 1) <> "#" Then
                             strLine = Trim(strLine)
                             ' Expects four hex digits, one separator character and then one hex
                             ' type digit. For example, "1780 0" gives key &H1780 with type 0. A
@@ -61,6 +60,8 @@ Public Class ReaderEngine
 
         Catch ex As Exception
             Throw New Exception(ex.Message)
+        Finally
+            If sr IsNot Nothing Then sr.Close()
         End Try
 
     End Sub

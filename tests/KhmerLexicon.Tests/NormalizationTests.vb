@@ -39,6 +39,14 @@ Public Class NormalizationTests
     End Sub
 
     <Fact>
+    Public Sub DataFileLineOfSpacesIsSkipped()
+        Dim path As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(path, "# Author : TordeTec Cambodia" & vbLf & "   " & vbLf & "1780 C" & vbLf)
+        Assert.Equal(KhmerTypeset.C_SOUTH_SUBSCRIPT, New ReaderEngine(path).getUnicodeType(&H1780))
+        IO.File.Delete(path)
+    End Sub
+
+    <Fact>
     Public Sub DataFileWithoutMarkerLineIsRefused()
         Dim path As String = IO.Path.GetTempFileName()
         IO.File.WriteAllText(path, "1780 C" & vbLf)
