@@ -137,7 +137,6 @@ Public Class ProgramTests
         filter.Show()
         Assert.Equal(LexiconStoreTests.VERB, filter.cbotype.Text)
         filter.RadioButton2.Checked = True
-        filter.RadioButton2.Checked = True
         Assert.Equal(LexiconStoreTests.PALI, filter.cbotype.Text)
         filter.btnok.PerformClick()
         window.btnsearch.PerformClick()
