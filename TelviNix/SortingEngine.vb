@@ -32,7 +32,7 @@ Public Class SortingEngine
 
                 Case RULE.CHOUNNAT_RULE
 
-                    chounnatRule.sort(strArray, colEng)
+                    ChounnatRule.sort(strArray, colEng)
 
                 Case RULE.PAN_RULE
 
@@ -62,7 +62,7 @@ Public Class SortingEngine
 
                 Case RULE.CHOUNNAT_RULE
 
-                    chounnatRule.sortMultiDimensionArray(strArray, colNum, rowSize, colSize, colEng)
+                    ChounnatRule.sortMultiDimensionArray(strArray, colNum, rowSize, colSize, colEng)
 
                 Case RULE.PAN_RULE
 
@@ -92,7 +92,7 @@ Public Class SortingEngine
 
                 Case RULE.CHOUNNAT_RULE
 
-                    chounnatRule.sortWithNormalisedOutput(strArray, colEng)
+                    ChounnatRule.sortWithNormalisedOutput(strArray, colEng)
 
                 Case RULE.PAN_RULE
 
@@ -121,7 +121,7 @@ Public Class SortingEngine
                 Case RULE.CHOUNNAT_RULE
 
 
-                    Call chounnatRule.sortMultiDimensionArrayWithNormalizedOutput(strArray, colNum, rowSize, colSize, colEng)
+                    Call ChounnatRule.sortMultiDimensionArrayWithNormalizedOutput(strArray, colNum, rowSize, colSize, colEng)
 
                 Case RULE.PAN_RULE
                     Call GeneralRule.sortMultiDimensionArrayWithNormalizedOutput(strArray, colNum, rowSize, colSize, colEng)

@@ -1,4 +1,4 @@
-Friend Partial Module chounnatRule
+Friend Partial Module ChounnatRule
     ''' <summary>
     ''' Sorts the whole array in place by the chounnat rule. An empty or one-element array is
     ''' returned unchanged, because the range 0 to Length - 1 never has i &lt; j.
