@@ -177,7 +177,7 @@ Public Class GeneralRuleCollation
                 ' A two-character key takes precedence; otherwise only the first character is
                 ' consumed and the second is read again as the start of the next key.
                 If collationDict.exist(key) Then
-                    index += 2
+                    index += Constant.KEY_LENGTH
                     Return key
                 Else
                     index += 1

@@ -3,7 +3,7 @@
 ''' count as not a number.
 ''' </summary>
 Public Class NumberCollation
-    Private numberSet() As Char = {Chr(Asc("0")), Chr(Asc("1")), Chr(Asc("2")), Chr(Asc("3")), Chr(Asc("4")), Chr(Asc("5")), Chr(Asc("6")), Chr(Asc("7")), Chr(Asc("8")), Chr(Asc("9"))}
+    Private numberSet() As Char = {"0"c, "1"c, "2"c, "3"c, "4"c, "5"c, "6"c, "7"c, "8"c, "9"c}
     Private Const POINT As Char = "."c
     Private Const VIRGULE As Char = ","c
     Private Const SUBSTRACT As Char = "-"c

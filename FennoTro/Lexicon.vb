@@ -68,8 +68,8 @@ Public MustInherit Class Lexicon
             Next
         Catch ex As Exception
             MsgBox( _
-                "Error Fucntion : CountDID" + Chr(13) + Chr(10) + _
-                "XMLFile : " + XMLPath + XMLData + Chr(13) + Chr(10) + _
+                "Error Fucntion : CountDID" + vbCrLf + _
+                "XMLFile : " + XMLPath + XMLData + vbCrLf + _
                 ex.Message, _
                 MsgBoxStyle.Exclamation)
             CountDID = -1
@@ -88,8 +88,8 @@ Public MustInherit Class Lexicon
             Next
         Catch ex As Exception
             MsgBox( _
-                "Error Fucntion : CountWID" + Chr(13) + Chr(10) + _
-                "XMLFile : " + XMLPath + XMLData + Chr(13) + Chr(10) + _
+                "Error Fucntion : CountWID" + vbCrLf + _
+                "XMLFile : " + XMLPath + XMLData + vbCrLf + _
                 ex.Message, _
                 MsgBoxStyle.Exclamation)
             CountWID = -1
@@ -108,8 +108,8 @@ Public MustInherit Class Lexicon
             Next
         Catch ex As Exception
             MsgBox( _
-                "Error Fucntion : DefinitionExist" + Chr(13) + Chr(10) + _
-                "XMLFile : " + XMLPath + XMLData + Chr(13) + Chr(10) + _
+                "Error Fucntion : DefinitionExist" + vbCrLf + _
+                "XMLFile : " + XMLPath + XMLData + vbCrLf + _
                 ex.Message, _
                 MsgBoxStyle.Exclamation)
             DefinitionExist = -1
@@ -130,8 +130,8 @@ Public MustInherit Class Lexicon
             Next
         Catch ex As Exception
             MsgBox( _
-                "Error Fucntion : DefinitionExist" + Chr(13) + Chr(10) + _
-                "XMLFile : " + XMLPath + XMLData + Chr(13) + Chr(10) + _
+                "Error Fucntion : DefinitionExist" + vbCrLf + _
+                "XMLFile : " + XMLPath + XMLData + vbCrLf + _
                 ex.Message, _
                 MsgBoxStyle.Exclamation)
             DefinitionExist = -1
@@ -152,8 +152,8 @@ Public MustInherit Class Lexicon
             Next
         Catch ex As Exception
             MsgBox( _
-                "Error Fucntion : GetDID" + Chr(13) + Chr(10) + _
-                "XMLFile : " + XMLPath + XMLData + Chr(13) + Chr(10) + _
+                "Error Fucntion : GetDID" + vbCrLf + _
+                "XMLFile : " + XMLPath + XMLData + vbCrLf + _
                 ex.Message, _
                 MsgBoxStyle.Exclamation)
             GetDID = -1
@@ -170,8 +170,8 @@ Public MustInherit Class Lexicon
             Next
         Catch ex As Exception
             MsgBox( _
-                "Error Fucntion : GetDID" + Chr(13) + Chr(10) + _
-                "XMLFile : " + XMLPath + XMLData + Chr(13) + Chr(10) + _
+                "Error Fucntion : GetDID" + vbCrLf + _
+                "XMLFile : " + XMLPath + XMLData + vbCrLf + _
                 ex.Message, _
                 MsgBoxStyle.Exclamation)
             GetDID = -1
@@ -188,8 +188,8 @@ Public MustInherit Class Lexicon
             Next
         Catch ex As Exception
             MsgBox( _
-                "Error Fucntion : GetWID" + Chr(13) + Chr(10) + _
-                "XMLFile : " + XMLPath + XMLData + Chr(13) + Chr(10) + _
+                "Error Fucntion : GetWID" + vbCrLf + _
+                "XMLFile : " + XMLPath + XMLData + vbCrLf + _
                 ex.Message, _
                 MsgBoxStyle.Exclamation)
             GetWID = -1
@@ -223,8 +223,8 @@ Public MustInherit Class Lexicon
             Next
         Catch ex As Exception
             MsgBox( _
-                "Error Fucntion : GetWID" + Chr(13) + Chr(10) + _
-                "XMLFile : " + XMLPath + XMLData + Chr(13) + Chr(10) + _
+                "Error Fucntion : GetWID" + vbCrLf + _
+                "XMLFile : " + XMLPath + XMLData + vbCrLf + _
                 ex.Message, _
                 MsgBoxStyle.Exclamation)
             GetWID = -1
@@ -244,8 +244,8 @@ Public MustInherit Class Lexicon
             Next
         Catch ex As Exception
             MsgBox( _
-                "Error Fucntion : GetWID" + Chr(13) + Chr(10) + _
-                "XMLFile : " + XMLPath + XMLData + Chr(13) + Chr(10) + _
+                "Error Fucntion : GetWID" + vbCrLf + _
+                "XMLFile : " + XMLPath + XMLData + vbCrLf + _
                 ex.Message, _
                 MsgBoxStyle.Exclamation)
             GetWID = -1
@@ -264,8 +264,8 @@ Public MustInherit Class Lexicon
             Next
         Catch ex As Exception
             MsgBox( _
-                "Error Fucntion : GrammarExist" + Chr(13) + Chr(10) + _
-                "XMLFile : " + XMLPath + XMLData + Chr(13) + Chr(10) + _
+                "Error Fucntion : GrammarExist" + vbCrLf + _
+                "XMLFile : " + XMLPath + XMLData + vbCrLf + _
                 ex.Message, _
                 MsgBoxStyle.Exclamation)
             GrammarExist = -1
@@ -284,8 +284,8 @@ Public MustInherit Class Lexicon
             Next
         Catch ex As Exception
             MsgBox( _
-                "Error Fucntion : RootTypeExist" + Chr(13) + Chr(10) + _
-                "XMLFile : " + XMLPath + XMLData + Chr(13) + Chr(10) + _
+                "Error Fucntion : RootTypeExist" + vbCrLf + _
+                "XMLFile : " + XMLPath + XMLData + vbCrLf + _
                 ex.Message, _
                 MsgBoxStyle.Exclamation)
             RootTypeExist = -1
@@ -307,8 +307,8 @@ Public MustInherit Class Lexicon
             Next
         Catch ex As Exception
             MsgBox( _
-                "Error Fucntion : RootTypeExist" + Chr(13) + Chr(10) + _
-                "XMLFile : " + XMLPath + XMLData + Chr(13) + Chr(10) + _
+                "Error Fucntion : RootTypeExist" + vbCrLf + _
+                "XMLFile : " + XMLPath + XMLData + vbCrLf + _
                 ex.Message, _
                 MsgBoxStyle.Exclamation)
             RootTypeExist = -1
@@ -327,8 +327,8 @@ Public MustInherit Class Lexicon
             Next
         Catch ex As Exception
             MsgBox( _
-                "Error Fucntion : WordExist" + Chr(13) + Chr(10) + _
-                "XMLFile : " + XMLPath + XMLData + Chr(13) + Chr(10) + _
+                "Error Fucntion : WordExist" + vbCrLf + _
+                "XMLFile : " + XMLPath + XMLData + vbCrLf + _
                 ex.Message, _
                 MsgBoxStyle.Exclamation)
             WordExist = -1
@@ -358,8 +358,8 @@ Public MustInherit Class Lexicon
             Next
         Catch ex As Exception
             MsgBox( _
-                "Error Fucntion : WordExist" + Chr(13) + Chr(10) + _
-                "XMLFile : " + XMLPath + XMLData + Chr(13) + Chr(10) + _
+                "Error Fucntion : WordExist" + vbCrLf + _
+                "XMLFile : " + XMLPath + XMLData + vbCrLf + _
                 ex.Message, _
                 MsgBoxStyle.Exclamation)
             WordExist = -1
@@ -378,8 +378,8 @@ Public MustInherit Class Lexicon
             Next
         Catch ex As Exception
             MsgBox( _
-                "Error Fucntion : WordExist" + Chr(13) + Chr(10) + _
-                "XMLFile : " + XMLPath + XMLData + Chr(13) + Chr(10) + _
+                "Error Fucntion : WordExist" + vbCrLf + _
+                "XMLFile : " + XMLPath + XMLData + vbCrLf + _
                 ex.Message, _
                 MsgBoxStyle.Exclamation)
             WordExist = -1
@@ -412,8 +412,8 @@ Public MustInherit Class Lexicon
             DeleteDefinition = True
         Catch ex As Exception
             MsgBox( _
-                "Error Fucntion : DeleteDefinition" + Chr(13) + Chr(10) + _
-                "XMLFile : " + XMLPath + XMLData + Chr(13) + Chr(10) + _
+                "Error Fucntion : DeleteDefinition" + vbCrLf + _
+                "XMLFile : " + XMLPath + XMLData + vbCrLf + _
                 ex.Message, _
                 MsgBoxStyle.Exclamation)
             DeleteDefinition = False
@@ -441,8 +441,8 @@ Public MustInherit Class Lexicon
             Next
         Catch ex As Exception
             MsgBox( _
-                "Error Fucntion : InformationExist" + Chr(13) + Chr(10) + _
-                "XMLFile : " + XMLPath + XMLData + Chr(13) + Chr(10) + _
+                "Error Fucntion : InformationExist" + vbCrLf + _
+                "XMLFile : " + XMLPath + XMLData + vbCrLf + _
                 ex.Message, _
                 MsgBoxStyle.Exclamation)
 

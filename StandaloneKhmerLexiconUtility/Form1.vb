@@ -661,7 +661,7 @@ n1:
     ''' cells stay paired with their words.
     ''' </summary>
     Public Sub sortArray(ByRef str() As String)
-        sorteng.sort(str, 0)
+        sorteng.sort(str, RULE.CHOUNNAT_DICTIONARY)
 
     End Sub
 

@@ -1,5 +1,5 @@
 Public Class NormalizationEngine
-    Dim terminatorGraph(9, 9) As Boolean
+    Dim terminatorGraph(TerminatorGraphInfo.SIZE - 1, TerminatorGraphInfo.SIZE - 1) As Boolean
     ''' <summary>
     ''' Shared across instances. The path is fixed by the first constructor call, relative to the
     ''' current directory at that moment, and later instances reuse it even if the directory has
@@ -172,7 +172,7 @@ Public Class NormalizationEngine
         End Try
     End Function
 
-    Dim typeMapp(20) As Byte
+    Dim typeMapp(KhmerTypeset.OTHERS) As Byte
     Private Function typeMapping(ByVal type As Byte) As Byte
         Try
             Return typeMapp(type)

@@ -54,7 +54,7 @@ Friend Partial Module ChounnatAndRule
             Do While l <= k
                 ' k has no floor; the loop ends at i only when the pivot compared with itself does
                 ' not give 1.
-                Do While colEng.collateString(strArray(k), strArray(i)) = 1
+                Do While colEng.collateString(strArray(k), strArray(i)) = CalmeLor.EnumCollation.greater_than
                     k = k - 1
                 Loop
 
@@ -62,7 +62,7 @@ Friend Partial Module ChounnatAndRule
 
                 ' Scanning stops at the array end rather than at j. The inner check avoids
                 ' indexing past the last element.
-                Do While (compVal = 0 OrElse compVal = 2) AndAlso l < strArray.Length()
+                Do While (compVal = CalmeLor.EnumCollation.equal OrElse compVal = CalmeLor.EnumCollation.less_than) AndAlso l < strArray.Length()
                     l = l + 1
                     If l < strArray.Length() Then compVal = colEng.collateString(strArray(l), strArray(i))
                 Loop
@@ -126,13 +126,13 @@ Friend Partial Module ChounnatAndRule
             k = j
 
             Do While l <= k
-                Do While colEng.collateStringWithNormalizedOutput(strArray(k), strArray(i)) = 1
+                Do While colEng.collateStringWithNormalizedOutput(strArray(k), strArray(i)) = CalmeLor.EnumCollation.greater_than
                     k = k - 1
                 Loop
 
                 compVal = colEng.collateStringWithNormalizedOutput(strArray(l), strArray(i))
 
-                Do While (compVal = 0 OrElse compVal = 2) AndAlso l < strArray.Length()
+                Do While (compVal = CalmeLor.EnumCollation.equal OrElse compVal = CalmeLor.EnumCollation.less_than) AndAlso l < strArray.Length()
                     l = l + 1
                     If l < strArray.Length() Then compVal = colEng.collateStringWithNormalizedOutput(strArray(l), strArray(i))
                 Loop
@@ -194,14 +194,14 @@ Friend Partial Module ChounnatAndRule
             k = j
 
             Do While l <= k
-                Do While colEng.collateString(strArray(k, colNum), strArray(i, colNum)) = 1
+                Do While colEng.collateString(strArray(k, colNum), strArray(i, colNum)) = CalmeLor.EnumCollation.greater_than
                     k = k - 1
                 Loop
 
                 Dim compVal As Byte = colEng.collateString(strArray(l, colNum), strArray(i, colNum))
 
                 ' Bounded by rowSize instead of j, so l can pass the current range.
-                Do While (compVal = 0 OrElse compVal = 2) AndAlso l < rowSize
+                Do While (compVal = CalmeLor.EnumCollation.equal OrElse compVal = CalmeLor.EnumCollation.less_than) AndAlso l < rowSize
                     l = l + 1
                     If l < rowSize Then compVal = colEng.collateString(strArray(l, colNum), strArray(i, colNum))
                 Loop
@@ -281,13 +281,13 @@ Friend Partial Module ChounnatAndRule
             k = j
 
             Do While l <= k
-                Do While colEng.collateStringWithNormalizedOutput(strArray(k, colNum), strArray(i, colNum)) = 1
+                Do While colEng.collateStringWithNormalizedOutput(strArray(k, colNum), strArray(i, colNum)) = CalmeLor.EnumCollation.greater_than
                     k = k - 1
                 Loop
 
                 Dim compVal As Byte = colEng.collateStringWithNormalizedOutput(strArray(l, colNum), strArray(i, colNum))
 
-                Do While (compVal = 0 OrElse compVal = 2) AndAlso l < rowSize
+                Do While (compVal = CalmeLor.EnumCollation.equal OrElse compVal = CalmeLor.EnumCollation.less_than) AndAlso l < rowSize
                     l = l + 1
                     If l < rowSize Then compVal = colEng.collateStringWithNormalizedOutput(strArray(l, colNum), strArray(i, colNum))
                 Loop

@@ -55,7 +55,7 @@ Friend Partial Module ChounnatRule
             Do While l <= k
                 ' There is no lower bound on k here; it stops at k = i only if comparing the pivot
                 ' with itself gives a value other than 1.
-                Do While colEng.collateChounnatRule(strArray(k), strArray(i)) = 1
+                Do While colEng.collateChounnatRule(strArray(k), strArray(i)) = CalmeLor.EnumCollation.greater_than
                     k = k - 1
                 Loop
 
@@ -63,7 +63,7 @@ Friend Partial Module ChounnatRule
 
                 ' The scan is bounded by the array length rather than by j. The length check
                 ' inside the loop keeps strArray(l) from being read past the end.
-                Do While (compVal = 0 OrElse compVal = 2) AndAlso l < strArray.Length()
+                Do While (compVal = CalmeLor.EnumCollation.equal OrElse compVal = CalmeLor.EnumCollation.less_than) AndAlso l < strArray.Length()
                     l = l + 1
                     If l < strArray.Length() Then compVal = colEng.collateChounnatRule(strArray(l), strArray(i))
                 Loop
@@ -129,13 +129,13 @@ Friend Partial Module ChounnatRule
             k = j
 
             Do While l <= k
-                Do While colEng.collateChounnatRuleWithNormalisedOutput(strArray(k), strArray(i)) = 1
+                Do While colEng.collateChounnatRuleWithNormalisedOutput(strArray(k), strArray(i)) = CalmeLor.EnumCollation.greater_than
                     k = k - 1
                 Loop
 
                 compVal = colEng.collateChounnatRuleWithNormalisedOutput(strArray(l), strArray(i))
 
-                Do While (compVal = 0 OrElse compVal = 2) AndAlso l < strArray.Length()
+                Do While (compVal = CalmeLor.EnumCollation.equal OrElse compVal = CalmeLor.EnumCollation.less_than) AndAlso l < strArray.Length()
                     l = l + 1
                     If l < strArray.Length() Then compVal = colEng.collateChounnatRuleWithNormalisedOutput(strArray(l), strArray(i))
                 Loop
@@ -198,7 +198,7 @@ Friend Partial Module ChounnatRule
             k = j
 
             Do While l <= k
-                Do While colEng.collateChounnatRule(strArray(k, colNum), strArray(i, colNum)) = 1
+                Do While colEng.collateChounnatRule(strArray(k, colNum), strArray(i, colNum)) = CalmeLor.EnumCollation.greater_than
                     k = k - 1
                 Loop
 
@@ -206,7 +206,7 @@ Friend Partial Module ChounnatRule
 
                 ' The bound here is rowSize, not j, so l may run past the current range to
                 ' rowSize.
-                Do While (compVal = 0 OrElse compVal = 2) AndAlso l < rowSize
+                Do While (compVal = CalmeLor.EnumCollation.equal OrElse compVal = CalmeLor.EnumCollation.less_than) AndAlso l < rowSize
                     l = l + 1
                     If l < rowSize Then compVal = colEng.collateChounnatRule(strArray(l, colNum), strArray(i, colNum))
                 Loop
@@ -286,13 +286,13 @@ Friend Partial Module ChounnatRule
             k = j
 
             Do While l <= k
-                Do While colEng.collateChounnatRuleWithNormalisedOutput(strArray(k, colNum), strArray(i, colNum)) = 1
+                Do While colEng.collateChounnatRuleWithNormalisedOutput(strArray(k, colNum), strArray(i, colNum)) = CalmeLor.EnumCollation.greater_than
                     k = k - 1
                 Loop
 
                 Dim compVal As Byte = colEng.collateChounnatRuleWithNormalisedOutput(strArray(l, colNum), strArray(i, colNum))
 
-                Do While (compVal = 0 OrElse compVal = 2) AndAlso l < rowSize
+                Do While (compVal = CalmeLor.EnumCollation.equal OrElse compVal = CalmeLor.EnumCollation.less_than) AndAlso l < rowSize
                     l = l + 1
                     If l < rowSize Then compVal = colEng.collateChounnatRuleWithNormalisedOutput(strArray(l, colNum), strArray(i, colNum))
                 Loop

@@ -240,7 +240,7 @@ Module GeneralRule
             k = j
 
             While (L <= k)
-                While (colEng.collateGeneralRule(strArray(k, colNum), strArray(i, colNum)) = 1)
+                While (colEng.collateGeneralRule(strArray(k, colNum), strArray(i, colNum)) = CalmeLor.EnumCollation.greater_than)
                     k -= 1
 
                 End While

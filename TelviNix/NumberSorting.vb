@@ -157,7 +157,7 @@ Module NumberSorting
             While (L <= k)
                 ValToBeCompared = colEng.collateNumber(strArray(k, colNum), strArray(i, colNum), format)
                 ' The k-side scan also stops on a non-number, before k is moved again.
-                While (ValToBeCompared = 1 OrElse ValToBeCompared = CalmeLor.EnumCollation.non_number_present)
+                While (ValToBeCompared = CalmeLor.EnumCollation.greater_than OrElse ValToBeCompared = CalmeLor.EnumCollation.non_number_present)
 
                     If (ValToBeCompared = CalmeLor.EnumCollation.non_number_present) Then
                         Return False
