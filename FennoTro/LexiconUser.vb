@@ -60,7 +60,7 @@ Public Class LexiconUser
             For Each WordRow In Ds.Tables("tblWords").Rows
                 ' The argument is a VB Like pattern: "*", "?", "#" and bracket lists act as
                 ' wildcards. To match one of these characters literally, bracket it, as "[*]".
-                If CType(WordRow("Word"), String) Like CStr(word) Then
+                If CType(WordRow("Word"), String) Like word Then
                     ' The sound list is emptied for each matching word and then holds only that
                     ' row's sound.
                     SubSound.Clear()
@@ -276,7 +276,7 @@ Public Class LexiconUser
             End If
 
             For Each WordRow In Ds.Tables("tblWords").Rows
-                If CType(WordRow("Word"), String) Like CStr(pWord) Then
+                If CType(WordRow("Word"), String) Like pWord Then
                     ' WID and DefID are kept as strings and compared with column values through
                     ' late-bound =.
                     WID = CType(WordRow("WID"), String)
@@ -378,7 +378,7 @@ Public Class LexiconUser
             End If
 
             For Each WordRow In Ds.Tables("tblWords").Rows
-                If CType(WordRow("Word"), String) Like CStr(pWord) Then
+                If CType(WordRow("Word"), String) Like pWord Then
                     WID = CType(WordRow("WID"), String)
                     For Each GrammarRow In Ds.Tables("tblWordGrammars").Rows
                         If GrammarRow("WID") = WID Then
@@ -454,7 +454,7 @@ Public Class LexiconUser
             End If
 
             For Each WordRow In Ds.Tables("tblWords").Rows
-                If CType(WordRow("Word"), String) Like CStr(pWord) Then
+                If CType(WordRow("Word"), String) Like pWord Then
                     WID = CType(WordRow("WID"), String)
                     For Each GrammarRow In Ds.Tables("tblWordGrammars").Rows
                         If GrammarRow("WID") = WID Then
@@ -528,7 +528,7 @@ Public Class LexiconUser
             End If
 
             For Each WordRow In Ds.Tables("tblWords").Rows
-                If CType(WordRow("Word"), String) Like CStr(pWord) Then
+                If CType(WordRow("Word"), String) Like pWord Then
                     WID = CType(WordRow("WID"), String)
                     For Each GrammarRow In Ds.Tables("tblWordGrammars").Rows
                         If GrammarRow("WID") = WID Then
@@ -622,7 +622,7 @@ Public Class LexiconUser
             End If
 
             For Each WordRow In Ds.Tables("tblWords").Rows
-                If CType(WordRow("Word"), String) Like CStr(pWord) Then
+                If CType(WordRow("Word"), String) Like pWord Then
                     WID = CType(WordRow("WID"), Integer)
                     For Each GrammarRow In Ds.Tables("tblWordGrammars").Rows
                         If GrammarRow("WID") = WID Then
@@ -686,7 +686,7 @@ Public Class LexiconUser
             End If
 
             For Each WordRow In Ds.Tables("tblWords").Rows
-                If CType(WordRow("Word"), String) Like CStr(pWord) Then
+                If CType(WordRow("Word"), String) Like pWord Then
                     WID = CType(WordRow("WID"), Integer)
                     For Each GrammarRow In Ds.Tables("tblWordGrammars").Rows
                         If GrammarRow("WID") = WID Then
@@ -750,7 +750,7 @@ Public Class LexiconUser
             End If
 
             For Each WordRow In Ds.Tables("tblWords").Rows
-                If CType(WordRow("Word"), String) Like CStr(pWord) Then
+                If CType(WordRow("Word"), String) Like pWord Then
                     WID = CType(WordRow("WID"), Integer)
                     For Each GrammarRow In Ds.Tables("tblWordGrammars").Rows
                         If GrammarRow("WID") = WID Then
@@ -814,7 +814,7 @@ Public Class LexiconUser
                 Exit Try
             End If
             For Each WordRow In Ds.Tables("tblWords").Rows
-                If CType(WordRow("Word"), String) Like CStr(pWord) Then
+                If CType(WordRow("Word"), String) Like pWord Then
                     WID = CType(WordRow("WID"), String)
                     For Each GrammarRow In Ds.Tables("tblWordGrammars").Rows
                         If GrammarRow("WID") = WID Then
@@ -887,7 +887,7 @@ Public Class LexiconUser
         Try
             If Not IsNothing(Ds) Then
                 For Each WordRow In Ds.Tables("tblWords").Rows
-                    If CType(WordRow("Word"), String) Like CStr(pWord) Then
+                    If CType(WordRow("Word"), String) Like pWord Then
                         ' Both sides are converted to String, so the WID comparison is textual.
                         Dim WID = CType(WordRow("WID"), String)
                         For Each Row In Ds.Tables("tblWordGrammars").Rows
@@ -929,7 +929,7 @@ Public Class LexiconUser
         Try
             If Not IsNothing(Ds) Then
                 For Each WordRow In Ds.Tables("tblWords").Rows
-                    If CType(WordRow("Word"), String) Like CStr(pWord) Then
+                    If CType(WordRow("Word"), String) Like pWord Then
                         Dim WID = CType(WordRow("WID"), String)
                         For Each Row In Ds.Tables("tblWordGrammars").Rows
                             If CType(Row("WID"), String) = WID Then
@@ -964,7 +964,7 @@ Public Class LexiconUser
         Dim String_Word, Str As String
 
         For Each WordRow In Ds.Tables("tblWords").Rows
-            If CType(WordRow("Word"), String) Like CStr(pWord) Then
+            If CType(WordRow("Word"), String) Like pWord Then
                 String_Word = CType(WordRow("WID"), String)
                 For Each DefRow In Ds.Tables("tblWordGrammars").Rows
                     If String_Word = DefRow("WID") Then
@@ -1008,7 +1008,7 @@ Public Class LexiconUser
             For Each WordRow In Ds.Tables("tblWords").Rows
                 ' A fresh WA for each row, which is used only when the word is not yet listed.
                 EachAltSpell = New WA
-                If CType(WordRow("Word"), String) Like CStr(pWord) Then
+                If CType(WordRow("Word"), String) Like pWord Then
                     For i = 0 To AltSpellList.Count - 1
                         If AltSpellList(i).Word = WordRow("Word") Then
                             AltSpellList(i).AltSpell.Add(CType(WordRow("ALTSpell"), String))
@@ -1070,7 +1070,7 @@ Public Class LexiconUser
             End If
 
             For Each WordRow In Ds.Tables("tblWords").Rows
-                If CType(WordRow("Word"), String) Like CStr(pWord) Then
+                If CType(WordRow("Word"), String) Like pWord Then
                     ' A new WA for each word row. The block below adds it only when no entry has
                     ' that word text.
                     EachAltSpell = New WA
@@ -1129,7 +1129,7 @@ Public Class LexiconUser
             End If
 
             For Each WordRow In Ds.Tables("tblWords").Rows
-                If CType(WordRow("Word"), String) Like CStr(pWord) Then
+                If CType(WordRow("Word"), String) Like pWord Then
                     EachAltSpell = New WA
                     WID = CType(WordRow("WID"), String)
                     For Each GrammarRow In Ds.Tables("tblWordGrammars").Rows
@@ -1184,7 +1184,7 @@ Public Class LexiconUser
             End If
 
             For Each WordRow In Ds.Tables("tblWords").Rows
-                If CType(WordRow("Word"), String) Like CStr(pWord) Then
+                If CType(WordRow("Word"), String) Like pWord Then
                     EachAltSpell = New WA
                     WID = CType(WordRow("WID"), String)
                     For Each GrammarRow In Ds.Tables("tblWordGrammars").Rows
@@ -1242,7 +1242,7 @@ Public Class LexiconUser
             End If
 
             For Each WordRow In Ds.Tables("tblWords").Rows
-                If CType(WordRow("Word"), String) Like CStr(pWord) Then
+                If CType(WordRow("Word"), String) Like pWord Then
                     WID = CType(WordRow("WID"), String)
                     For Each GrammarRow In Ds.Tables("tblWordGrammars").Rows
                         If GrammarRow("WID") = WID Then
@@ -1325,7 +1325,7 @@ Public Class LexiconUser
             End If
 
             For Each WordRow In Ds.Tables("tblWords").Rows
-                If CType(WordRow("Word"), String) Like CStr(pWord) Then
+                If CType(WordRow("Word"), String) Like pWord Then
                     WID = CType(WordRow("WID"), String)
                     For Each GrammarRow In Ds.Tables("tblWordGrammars").Rows
                         If GrammarRow("WID") = WID Then
@@ -1385,7 +1385,7 @@ Public Class LexiconUser
             End If
 
             For Each WordRow In Ds.Tables("tblWords").Rows
-                If CType(WordRow("Word"), String) Like CStr(pWord) Then
+                If CType(WordRow("Word"), String) Like pWord Then
                     WID = CType(WordRow("WID"), String)
                     For Each GrammarRow In Ds.Tables("tblWordGrammars").Rows
                         If GrammarRow("WID") = WID Then
@@ -1446,7 +1446,7 @@ Public Class LexiconUser
             End If
 
             For Each WordRow In Ds.Tables("tblWords").Rows
-                If CType(WordRow("Word"), String) Like CStr(pWord) Then
+                If CType(WordRow("Word"), String) Like pWord Then
                     WID = CType(WordRow("WID"), String)
                     For Each GrammarRow In Ds.Tables("tblWordGrammars").Rows
                         If GrammarRow("WID") = WID Then
@@ -1639,7 +1639,7 @@ Public Class LexiconUser
         Dim WordRow As WordWID
 
         For Each Row In Ds.Tables("tblWords").Rows
-            If CType(Row("Word"), String) Like CStr(Word) Then
+            If CType(Row("Word"), String) Like Word Then
                 WID.Add(Row("Word"), Row("WID"))
             End If
         Next
@@ -1672,7 +1672,7 @@ Public Class LexiconUser
         Dim Temp As String
 
         For Each Row In Ds.Tables("tblWords").Rows
-            If CType(Row("Word"), String) Like CStr(Word) Then
+            If CType(Row("Word"), String) Like Word Then
                 WodIDs.Add(Row("Word"), Row("WID"))
             End If
         Next
@@ -1716,7 +1716,7 @@ Public Class LexiconUser
 
         'Selected Right Words
         For Each Row In Ds.Tables("tblWords").Rows
-            If CType(Row("Word"), String) Like CStr(Word) Then
+            If CType(Row("Word"), String) Like Word Then
                 WodIDs.Add(Row("Word"), Row("WID"))
             End If
         Next
@@ -1771,7 +1771,7 @@ Public Class LexiconUser
 
         'Find  WID
         For Each Row In Ds.Tables("tblWords").Rows
-            If CType(Row("Word"), String) Like CStr(Word) Then
+            If CType(Row("Word"), String) Like Word Then
                 WodIDs.Add(Row("Word"), Row("WID"))
             End If
         Next
@@ -1818,7 +1818,7 @@ Public Class LexiconUser
 
         'Fetching Right WIDs
         For Each Row In Ds.Tables("tblWords").Rows
-            If CType(Row("Word"), String) Like CStr(Word) Then
+            If CType(Row("Word"), String) Like Word Then
                 W.Add(Row("Word"), Row("WID"))
             End If
         Next

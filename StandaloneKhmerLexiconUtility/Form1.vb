@@ -51,8 +51,8 @@ Public Class Form1
         '############# Get Root Description From Database ###################
         '#####################################################################
 
-        Dim objuser As New LexiconUser, rootlist As New WordRoots, oldroot, sounds As String
-        Dim dem, newrow, i1, j, cnt As Integer, prestr As String = ""
+        Dim objuser As New LexiconUser, rootlist As New WordRoots
+        Dim i1, j, cnt As Integer, prestr As String = ""
         Dim strroots() As String
         Dim lstresult As Hashtable = New Hashtable
 
@@ -163,8 +163,8 @@ Public Class Form1
         '#####################################################################
 
         Dim objuser As New LexiconUser
-        Dim grammarlist As New WordGrammars, oldroot, sounds As String
-        Dim dem, newrow, i1, j, cnt As Integer, prestr As String = ""
+        Dim grammarlist As New WordGrammars, oldroot As String
+        Dim i1, j As Integer, prestr As String = ""
         Dim strroots() As String
         Dim lstresult As Hashtable = New Hashtable
 
@@ -257,13 +257,13 @@ Public Class Form1
     ''' </summary>
     Public Sub ShowBYType(ByVal word As String, ByVal type As String, ByVal Typetext As String)
         Dim strRootWord(100), strTitle, newitem, prewords As String
-        Dim I, i2, rootcount As Integer, objlexicon As New LexiconManagement, root As String, lancode() As String = {"-", "-"}
+        Dim I, rootcount As Integer, objlexicon As New LexiconManagement, root As String, lancode() As String = {"-", "-"}
         '####################################################################
         '############# Get Words By Type From Database ###################
         '#####################################################################
 
-        Dim objuser As New LexiconUser, wordroots As New Words, oldroot, sounds, typedesp As String
-        Dim dem, newrow, i1, j, cnt As Integer, prestr As String = ""
+        Dim objuser As New LexiconUser, wordroots As New Words, typedesp As String
+        Dim i1, cnt As Integer, prestr As String = ""
         Dim strroots() As String
         Dim lstresult As Hashtable = New Hashtable
 
@@ -441,15 +441,15 @@ Public Class Form1
     ''' flag is False are left out.
     ''' </summary>
     Public Function DIC_Sorted(ByVal word As String, Optional ByVal SGType As Boolean = True, Optional ByVal SRType As Boolean = True, Optional ByVal Difinition As Boolean = True, Optional ByVal Example As Boolean = True)
-        Dim sounds, strdefinition As String, strTitle, newitem, prewords As String
-        Dim I, s2, i2, rootcount, spell As Integer, Diffinitionr As String, lancode() As String = {"-", "-"}
-        Dim objuser As New LexiconUser, wordDictionary As New FennoTro.Dictionary, root, newRow, strgrammarword, altspell As String
+        Dim strTitle, newitem As String
+        Dim I, s2, rootcount As Integer, Diffinitionr As String, lancode() As String = {"-", "-"}
+        Dim objuser As New LexiconUser, wordDictionary As New FennoTro.Dictionary, root, strgrammarword, altspell As String
         Dim lstresult As Hashtable = New Hashtable
         ReDim lancode(2)
         lancode(0) = "#f5f5f5"
         lancode(1) = "#dcdcdc"
 
-        Dim dem, i1, j, cnt As Integer, prestr As String, oldroot As String, preword As String, oldword As String, preword1 As String
+        Dim j, cnt As Integer, prestr As String, oldroot As String, preword As String, oldword As String, preword1 As String
         Dim strroots() As String
         '####################################################################
         '############# Get Dictionary From Database ###################

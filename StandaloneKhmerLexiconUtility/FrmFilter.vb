@@ -28,10 +28,6 @@ Public Class FrmFilter
     End Sub
 
     Private Sub btncancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btncancel.Click
-        GlobalVar.sgtype = GlobalVar.sgtype
-        GlobalVar.srtype = GlobalVar.srtype
-        GlobalVar.sdif = GlobalVar.sdif
-        GlobalVar.SExample = GlobalVar.SExample
         GlobalVar.show = oldshow
         GlobalVar.type = oldtype
         Me.Close()

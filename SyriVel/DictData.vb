@@ -4,8 +4,6 @@
 Public Class DictData
     Inherits System.Collections.DictionaryBase
 
-    Const MINCODE = &H1780
-
     Public Sub New()
         ' Do Nothing
     End Sub
@@ -18,7 +16,7 @@ Public Class DictData
         Get
             ' A missing key reads as Nothing, which converts to 0 (CONSONANT), so call Contains
             ' first.
-            Return CType(Dictionary.Item(key), Integer)
+            Return CType(Dictionary.Item(key), Byte)
         End Get
         Set(ByVal Value As Byte)
             Dictionary.Item(key) = Value

@@ -6,19 +6,14 @@ Imports System.IO
 ''' </summary>
 Public Class ReaderEngine
 
-    Const asteriskCode = Asc("*")
-
     Protected dico As DictData
 
     Sub New(ByVal fileName As String)
         Dim strLine As String = ""
 
         Dim unicode As Integer
-        Dim sumLine As Integer = 0
-        Dim i As Integer = 0
         Dim sr As System.IO.StreamReader
         Dim strType As Byte = 0
-        Dim countLine As Integer = 1
 
         dico = New DictData
 
@@ -48,8 +43,6 @@ Public Class ReaderEngine
                     End If
                     ' At end of file ReadLine returns Nothing, and Nothing <> "" is False, so the
                     ' final pass adds nothing.
-                    countLine += 1
-
                 Loop Until strLine Is Nothing
                 sr.Close()
             Else
