@@ -17,20 +17,20 @@ Friend Partial Module ChounnatAndRule
     ''' stays logarithmic in the range size.
     ''' </summary>
     Private Sub quickSort(ByRef strArray() As String, ByVal i As Integer, ByVal j As Integer, ByRef colEng As CalmeLor.CollationEngine)
-        Dim iContr As Integer = 0
+        Dim pivot As Integer = 0
 
         Try
             Do While i < j
-                place(strArray, i, j, iContr, colEng)
+                place(strArray, i, j, pivot, colEng)
 
                 ' With i = 0, j = 9 and the pivot at 6, the left part holds 6 items and the right
                 ' holds 3. So 7 to 9 is recursed and j becomes 5.
-                If j - iContr > iContr - i Then
-                    quickSort(strArray, i, iContr - 1, colEng)
-                    i = iContr + 1
+                If j - pivot > pivot - i Then
+                    quickSort(strArray, i, pivot - 1, colEng)
+                    i = pivot + 1
                 Else
-                    quickSort(strArray, iContr + 1, j, colEng)
-                    j = iContr - 1
+                    quickSort(strArray, pivot + 1, j, colEng)
+                    j = pivot - 1
                 End If
             Loop
         Catch ex As Exception
@@ -97,18 +97,18 @@ Friend Partial Module ChounnatAndRule
     End Sub
 
     Private Sub quickSortWithNormalisedOutput(ByRef strArray() As String, ByVal i As Integer, ByVal j As Integer, ByRef colEng As CalmeLor.CollationEngine)
-        Dim iContr As Integer = 0
+        Dim pivot As Integer = 0
 
         Try
             Do While i < j
-                placeWithNormalisedOutput(strArray, i, j, iContr, colEng)
+                placeWithNormalisedOutput(strArray, i, j, pivot, colEng)
 
-                If j - iContr > iContr - i Then
-                    quickSortWithNormalisedOutput(strArray, i, iContr - 1, colEng)
-                    i = iContr + 1
+                If j - pivot > pivot - i Then
+                    quickSortWithNormalisedOutput(strArray, i, pivot - 1, colEng)
+                    i = pivot + 1
                 Else
-                    quickSortWithNormalisedOutput(strArray, iContr + 1, j, colEng)
-                    j = iContr - 1
+                    quickSortWithNormalisedOutput(strArray, pivot + 1, j, colEng)
+                    j = pivot - 1
                 End If
             Loop
         Catch ex As Exception
@@ -167,18 +167,18 @@ Friend Partial Module ChounnatAndRule
     End Sub
 
     Private Sub quickSortMultiDimensionArray(ByRef strArray(,) As String, ByVal i As Integer, ByVal j As Integer, ByVal colNum As Short, ByVal rowSize As Integer, ByVal colSize As Integer, ByRef colEng As CalmeLor.CollationEngine)
-        Dim iContr As Integer = 0
+        Dim pivot As Integer = 0
 
         Try
             Do While i < j
-                placeMultiDimensionArray(strArray, i, j, iContr, colNum, rowSize, colSize, colEng)
+                placeMultiDimensionArray(strArray, i, j, pivot, colNum, rowSize, colSize, colEng)
 
-                If j - iContr > iContr - i Then
-                    quickSortMultiDimensionArray(strArray, i, iContr - 1, colNum, rowSize, colSize, colEng)
-                    i = iContr + 1
+                If j - pivot > pivot - i Then
+                    quickSortMultiDimensionArray(strArray, i, pivot - 1, colNum, rowSize, colSize, colEng)
+                    i = pivot + 1
                 Else
-                    quickSortMultiDimensionArray(strArray, iContr + 1, j, colNum, rowSize, colSize, colEng)
-                    j = iContr - 1
+                    quickSortMultiDimensionArray(strArray, pivot + 1, j, colNum, rowSize, colSize, colEng)
+                    j = pivot - 1
                 End If
             Loop
         Catch ex As Exception
@@ -251,18 +251,18 @@ Friend Partial Module ChounnatAndRule
     End Sub
 
     Private Sub quickSortMultiDimensionArrayWithNormalizedOutput(ByRef strArray(,) As String, ByVal i As Integer, ByVal j As Integer, ByVal colNum As Short, ByVal rowSize As Integer, ByVal colSize As Integer, ByRef colEng As CalmeLor.CollationEngine)
-        Dim iContr As Integer = 0
+        Dim pivot As Integer = 0
 
         Try
             Do While i < j
-                placeMultiDimensionArrayWithNormalizedOutput(strArray, i, j, iContr, colNum, rowSize, colSize, colEng)
+                placeMultiDimensionArrayWithNormalizedOutput(strArray, i, j, pivot, colNum, rowSize, colSize, colEng)
 
-                If j - iContr > iContr - i Then
-                    quickSortMultiDimensionArrayWithNormalizedOutput(strArray, i, iContr - 1, colNum, rowSize, colSize, colEng)
-                    i = iContr + 1
+                If j - pivot > pivot - i Then
+                    quickSortMultiDimensionArrayWithNormalizedOutput(strArray, i, pivot - 1, colNum, rowSize, colSize, colEng)
+                    i = pivot + 1
                 Else
-                    quickSortMultiDimensionArrayWithNormalizedOutput(strArray, iContr + 1, j, colNum, rowSize, colSize, colEng)
-                    j = iContr - 1
+                    quickSortMultiDimensionArrayWithNormalizedOutput(strArray, pivot + 1, j, colNum, rowSize, colSize, colEng)
+                    j = pivot - 1
                 End If
             Loop
         Catch ex As Exception

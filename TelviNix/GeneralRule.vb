@@ -23,20 +23,20 @@ Module GeneralRule
     ''' the pivot lands at 7, the call recurses into 8..9 and the loop goes on with j = 6.
     ''' </summary>
     Private Sub quickSort(ByRef strArray() As String, ByVal i As Integer, ByVal j As Integer, ByRef colEng As CalmeLor.CollationEngine)
-        Dim Pin As Integer = 0
+        Dim pivot As Integer = 0
 
         Try
             While (i < j)
-                place(strArray, i, j, Pin, colEng)
+                place(strArray, i, j, pivot, colEng)
 
-                If (j - Pin) > (Pin - i) Then
-                    quickSort(strArray, i, Pin - 1, colEng)
+                If (j - pivot) > (pivot - i) Then
+                    quickSort(strArray, i, pivot - 1, colEng)
 
-                    i = Pin + 1
+                    i = pivot + 1
                 Else
-                    quickSort(strArray, Pin + 1, j, colEng)
+                    quickSort(strArray, pivot + 1, j, colEng)
 
-                    j = Pin - 1
+                    j = pivot - 1
                 End If
             End While
         Catch ex As Exception
@@ -120,20 +120,20 @@ Module GeneralRule
     End Sub
 
     Private Sub quickSortWithNormalisedOutput(ByRef strArray() As String, ByVal i As Integer, ByVal j As Integer, ByRef colEng As CalmeLor.CollationEngine)
-        Dim Pin As Integer = 0
+        Dim pivot As Integer = 0
 
         Try
             While (i < j)
-                placeWithNormalisedOutput(strArray, i, j, Pin, colEng)
+                placeWithNormalisedOutput(strArray, i, j, pivot, colEng)
 
-                If (j - Pin) > (Pin - i) Then
-                    quickSortWithNormalisedOutput(strArray, i, Pin - 1, colEng)
+                If (j - pivot) > (pivot - i) Then
+                    quickSortWithNormalisedOutput(strArray, i, pivot - 1, colEng)
 
-                    i = Pin + 1
+                    i = pivot + 1
                 Else
-                    quickSortWithNormalisedOutput(strArray, Pin + 1, j, colEng)
+                    quickSortWithNormalisedOutput(strArray, pivot + 1, j, colEng)
 
-                    j = Pin - 1
+                    j = pivot - 1
                 End If
             End While
 
@@ -207,17 +207,17 @@ Module GeneralRule
     End Sub
 
     Private Sub quickSortMultiDimensionArray(ByRef strArray(,) As String, ByVal i As Integer, ByVal j As Integer, ByVal colNum As Short, ByVal rowSize As Integer, ByVal colSize As Integer, ByRef colEng As CalmeLor.CollationEngine)
-        Dim Pin As Integer = 0
+        Dim pivot As Integer = 0
 
         Try
             While (i < j)
-                placeMultiDimensionArray(strArray, i, j, Pin, colNum, rowSize, colSize, colEng)
-                If (j - Pin) > (Pin - i) Then
-                    quickSortMultiDimensionArray(strArray, i, Pin - 1, colNum, rowSize, colSize, colEng)
-                    i = Pin + 1
+                placeMultiDimensionArray(strArray, i, j, pivot, colNum, rowSize, colSize, colEng)
+                If (j - pivot) > (pivot - i) Then
+                    quickSortMultiDimensionArray(strArray, i, pivot - 1, colNum, rowSize, colSize, colEng)
+                    i = pivot + 1
                 Else
-                    quickSortMultiDimensionArray(strArray, Pin + 1, j, colNum, rowSize, colSize, colEng)
-                    j = Pin - 1
+                    quickSortMultiDimensionArray(strArray, pivot + 1, j, colNum, rowSize, colSize, colEng)
+                    j = pivot - 1
                 End If
             End While
         Catch ex As Exception
@@ -307,17 +307,17 @@ Module GeneralRule
     End Sub
 
     Private Sub quickSortMultiDimensionArrayWithNormalizedOutput(ByRef strArray(,) As String, ByVal i As Integer, ByVal j As Integer, ByVal colNum As Short, ByVal rowSize As Integer, ByVal colSize As Integer, ByRef colEng As CalmeLor.CollationEngine)
-        Dim Pin As Integer = 0
+        Dim pivot As Integer = 0
 
         Try
             While (i < j)
-                placeMultiDimensionArrayWithNormalizedOutput(strArray, i, j, Pin, colNum, rowSize, colSize, colEng)
-                If (j - Pin) > (Pin - i) Then
-                    quickSortMultiDimensionArrayWithNormalizedOutput(strArray, i, Pin - 1, colNum, rowSize, colSize, colEng)
-                    i = Pin + 1
+                placeMultiDimensionArrayWithNormalizedOutput(strArray, i, j, pivot, colNum, rowSize, colSize, colEng)
+                If (j - pivot) > (pivot - i) Then
+                    quickSortMultiDimensionArrayWithNormalizedOutput(strArray, i, pivot - 1, colNum, rowSize, colSize, colEng)
+                    i = pivot + 1
                 Else
-                    quickSortMultiDimensionArrayWithNormalizedOutput(strArray, Pin + 1, j, colNum, rowSize, colSize, colEng)
-                    j = Pin - 1
+                    quickSortMultiDimensionArrayWithNormalizedOutput(strArray, pivot + 1, j, colNum, rowSize, colSize, colEng)
+                    j = pivot - 1
                 End If
             End While
         Catch ex As Exception

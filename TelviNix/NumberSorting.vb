@@ -16,20 +16,20 @@ Module NumberSorting
     End Sub
 
     Private Sub quickSort(ByRef strArray() As String, ByVal i As Integer, ByVal j As Integer, ByRef colEng As CalmeLor.CollationEngine, ByVal format As FORMAT)
-        Dim pin As Integer = 0
+        Dim pivot As Integer = 0
 
         Try
             While (i < j)
-                place(strArray, i, j, pin, colEng, format)
+                place(strArray, i, j, pivot, colEng, format)
 
                 ' Recursing into the smaller side keeps the recursion depth near log2 of the
                 ' length.
-                If (j - pin) > (pin - i) Then
-                    quickSort(strArray, i, pin - 1, colEng, format)
-                    i = pin + 1
+                If (j - pivot) > (pivot - i) Then
+                    quickSort(strArray, i, pivot - 1, colEng, format)
+                    i = pivot + 1
                 Else
-                    quickSort(strArray, pin + 1, j, colEng, format)
-                    j = pin - 1
+                    quickSort(strArray, pivot + 1, j, colEng, format)
+                    j = pivot - 1
                 End If
             End While
 
@@ -120,19 +120,19 @@ Module NumberSorting
 
 
     Private Sub quickSortMultiDimensionArray(ByRef strArray(,) As String, ByVal i As Integer, ByVal j As Integer, ByVal colNum As Int16, ByVal rowSize As Integer, ByVal colSize As Integer, ByRef colEng As CalmeLor.CollationEngine, ByVal format As FORMAT)
-        Dim Pin As Integer = 0
+        Dim pivot As Integer = 0
 
         Try
             While (i < j)
-                If Not placeMultiDimensionArray(strArray, i, j, Pin, colNum, rowSize, colSize, colEng, format) Then
+                If Not placeMultiDimensionArray(strArray, i, j, pivot, colNum, rowSize, colSize, colEng, format) Then
                     Throw New Exception("Number sorting is not possible. There are some non-number elements.")
                 End If
-                If (j - Pin) > (Pin - i) Then
-                    quickSortMultiDimensionArray(strArray, i, Pin - 1, colNum, rowSize, colSize, colEng, format)
-                    i = Pin + 1
+                If (j - pivot) > (pivot - i) Then
+                    quickSortMultiDimensionArray(strArray, i, pivot - 1, colNum, rowSize, colSize, colEng, format)
+                    i = pivot + 1
                 Else
-                    quickSortMultiDimensionArray(strArray, Pin + 1, j, colNum, rowSize, colSize, colEng, format)
-                    j = Pin - 1
+                    quickSortMultiDimensionArray(strArray, pivot + 1, j, colNum, rowSize, colSize, colEng, format)
+                    j = pivot - 1
                 End If
             End While
         Catch ex As Exception
