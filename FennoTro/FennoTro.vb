@@ -17,7 +17,7 @@ End Class
 
 Public Class AltSpell
     Inherits System.Collections.CollectionBase
-    Default Public ReadOnly Property a(ByVal ind As Integer) As String
+    Default Public ReadOnly Property Item(ByVal ind As Integer) As String
         Get
             Return InnerList(ind)
         End Get
@@ -179,7 +179,7 @@ Public Class Dictionary
     ''' <summary>
     ''' Throws ArgumentOutOfRangeException for an index outside 0 to Count - 1.
     ''' </summary>
-    Default Public ReadOnly Property b(ByVal index As Integer) As WordDictionary
+    Default Public ReadOnly Property Item(ByVal index As Integer) As WordDictionary
         Get
             Return CType(Me.InnerList.Item(index), WordDictionary)
         End Get

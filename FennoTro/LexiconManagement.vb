@@ -127,7 +127,7 @@ Partial Public Class LexiconManagement
         Dim myGrams As New Gram_s ' stands for Grammar Struct which contain definition, grammartype, definitiondescription etc...
         Dim GID As Integer ' Grammar Occurance
         Try
-            Dim DaleteWID As Long = -1
+            Dim DeleteWID As Long = -1
             Dim dr As DataRow, drGrammar As DataRow, drDelete As DataRow
             ' Declare to hold the DeleteWID and to be deleted datarow
             For Each dr In myDataSet.Tables("tblWords").Rows 'grammar rows
@@ -135,17 +135,17 @@ Partial Public Class LexiconManagement
                 ' A word is identified by Word, Sound and ALTSpell together, and only the first
                 ' matching row is taken.
                 If (dr.Item("Word") = Word) And (dr.Item("Sound") = Sound) And (dr.Item("ALTSpell") = ALTSpell) Then
-                    DaleteWID = CType(dr.Item("WID"), Long)
+                    DeleteWID = CType(dr.Item("WID"), Long)
                     drDelete = dr
                     Exit For
                 End If
             Next
             'to store all grams assigned to this word
-            If DaleteWID <> -1 Then
+            If DeleteWID <> -1 Then
                 ' GID and DID pairs are collected before anything is removed, so the removals
                 ' below never change a table while it is being looped over.
                 For Each dr In myDataSet.Tables("tblWordGrammars").Rows 'grammar rows
-                    If dr.Item("WID") = DaleteWID Then
+                    If dr.Item("WID") = DeleteWID Then
                         myGrams.Add(CType(dr.Item("GID"), Long), CType(dr.Item("DID"), Long))  ' add the GID and the DID to the Struct Gram_s
                     End If
                 Next

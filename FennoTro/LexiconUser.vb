@@ -961,13 +961,13 @@ Public Class LexiconUser
         Dim DefRow, WordRow As DataRow
         Dim WordList As New Words
         Dim Found As Boolean
-        Dim String_Word, Str As String
+        Dim WID, Str As String
 
         For Each WordRow In Ds.Tables("tblWords").Rows
             If CType(WordRow("Word"), String) Like pWord Then
-                String_Word = CType(WordRow("WID"), String)
+                WID = CType(WordRow("WID"), String)
                 For Each DefRow In Ds.Tables("tblWordGrammars").Rows
-                    If String_Word = DefRow("WID") Then
+                    If WID = DefRow("WID") Then
                         If DefRow("RDescription") = pValue Then
                             For Each Str In WordList
                                 If Str = WordRow("Word") Then
@@ -1808,8 +1808,8 @@ Public Class LexiconUser
     ''' </summary>
     Public Function GetRoot(ByVal Word As String, ByVal Grammar As String) As WordRoots
         Dim Row As DataRow
-        Dim W As New WordIDs
-        Dim WW As New WordIDs
+        Dim WodIDs As New WordIDs
+        Dim GrammarIDs As New WordIDs
         Dim WodRoots As New WordRoots
         Dim WObj As WordRoot
         Dim RObj As RootBody
@@ -1819,12 +1819,12 @@ Public Class LexiconUser
         'Fetching Right WIDs
         For Each Row In Ds.Tables("tblWords").Rows
             If CType(Row("Word"), String) Like Word Then
-                W.Add(Row("Word"), Row("WID"))
+                WodIDs.Add(Row("Word"), Row("WID"))
             End If
         Next
 
         'Rmoving Any WIDs that does not have the grammar
-        For Each WordID In W
+        For Each WordID In WodIDs
             Found = False
             For Each Row In Ds.Tables("tblWordGrammars").Rows
                 If WordID.WID = Row("WID") And Row("GType") = Grammar Then
@@ -1832,12 +1832,12 @@ Public Class LexiconUser
                     Exit For
                 End If
             Next
-            ' A WID joins WW once, however many of its rows carry the grammar.
-            If Found = True Then WW.Add(WordID.Word, WordID.WID)
+            ' A WID joins GrammarIDs once, however many of its rows carry the grammar.
+            If Found = True Then GrammarIDs.Add(WordID.Word, WordID.WID)
         Next
 
         'Finding Roots
-        For Each WID As WordWID In WW
+        For Each WID As WordWID In GrammarIDs
             WObj = New WordRoot
             WObj.Word = WID.Word
 

@@ -8,10 +8,10 @@ Public Class Form1
     Dim textfont As String = """Khmer Kep"""
     Dim fancyfont As String = """Khmer Mool"""
     ''' <summary>
-    ''' K_enter gates the Enter-key search in txtword_KeyUp. widecard is set only by the 8 key and
+    ''' K_enter gates the Enter-key search in txtword_KeyUp. wildcard is set only by the 8 key and
     ''' is never set back to False, so it stays True for the rest of the session.
     ''' </summary>
-    Dim K_enter As Boolean = True, widecard As Boolean = False
+    Dim K_enter As Boolean = True, wildcard As Boolean = False
 
     Public Sub New()
         MyBase.New()
@@ -46,7 +46,7 @@ Public Class Form1
     Sub ShowRoot(ByVal word As String)
         Dim strRootWord(100), strTitle, newitem, prewords As String
         Dim I, i2, rootcount As Integer
-        Dim objlexicon As New LexiconManagement, root As String, lancode() As String = {"-", "-"}
+        Dim objlexicon As New LexiconManagement, root As String, rowcolor() As String = {"-", "-"}
         '####################################################################
         '############# Get Root Description From Database ###################
         '#####################################################################
@@ -58,10 +58,10 @@ Public Class Form1
 
 
         rootcount = 1
-        ReDim lancode(2)
+        ReDim rowcolor(2)
         ' Row background colours. Rows alternate between index 0 and 1.
-        lancode(0) = "#f5f5f5"
-        lancode(1) = "#dcdcdc"
+        rowcolor(0) = "#f5f5f5"
+        rowcolor(1) = "#dcdcdc"
 
         rootlist = objuser.GetRoot(Trim(word))
 
@@ -102,9 +102,9 @@ Public Class Form1
                                 i1 = i1 + 1
                             Else
                                 ' A word seen earlier but not directly before gets an extra row,
-                                ' always in lancode(1). It is kept under the same key so sorting
+                                ' always in rowcolor(1). It is kept under the same key so sorting
                                 ' keeps its rows together.
-                                lstresult.Item(rootlist(I).Word) = lstresult.Item(rootlist(I).Word) & "<tr bgcolor=" & lancode(rootcount) & ">" & newitem
+                                lstresult.Item(rootlist(I).Word) = lstresult.Item(rootlist(I).Word) & "<tr bgcolor=" & rowcolor(rootcount) & ">" & newitem
                             End If
                         End If
                     End If
@@ -124,15 +124,15 @@ Public Class Form1
 
         For Each root In strroots
 
-            ' i2 alternates starting at 1. With three words the colours run lancode(1),
-            ' lancode(0), lancode(1).
+            ' i2 alternates starting at 1. With three words the colours run rowcolor(1),
+            ' rowcolor(0), rowcolor(1).
             If i2 = 0 Then
                 i2 = 1
             Else
                 i2 = 0
             End If
 
-            strTitle = strTitle & "<tr bgcolor=" & lancode(i2) & ">" & lstresult.Item(root)
+            strTitle = strTitle & "<tr bgcolor=" & rowcolor(i2) & ">" & lstresult.Item(root)
         Next
 
         ' count is a form field. Dictionary and the status bar read it after each view is built.
@@ -157,22 +157,22 @@ Public Class Form1
     Sub ShowGrammar(ByVal word As String, Optional ByVal Type As String = "")
         Dim strRootWord(100), strTitle, newitem, prewords As String
         Dim I, i2, rootcount As Integer
-        Dim objlexicon As New LexiconManagement, root As String, lancode() As String = {"-", "-"}
+        Dim objlexicon As New LexiconManagement, root As String, rowcolor() As String = {"-", "-"}
         '####################################################################
         '############# Get Grammar From Database ###################
         '#####################################################################
 
         Dim objuser As New LexiconUser
-        Dim grammarlist As New WordGrammars, oldroot As String
+        Dim grammarlist As New WordGrammars, grammarword As String
         Dim i1, j As Integer, prestr As String = ""
         Dim strroots() As String
         Dim lstresult As Hashtable = New Hashtable
 
 
         rootcount = 1
-        ReDim lancode(2)
-        lancode(0) = "#f5f5f5"
-        lancode(1) = "#dcdcdc"
+        ReDim rowcolor(2)
+        rowcolor(0) = "#f5f5f5"
+        rowcolor(1) = "#dcdcdc"
         Dim objaltspell As New WordAltSpell
         ' Only whether Type is empty matters. Any non-empty value sends the fixed filter literal,
         ' not Type itself.
@@ -190,19 +190,19 @@ Public Class Form1
 
                 If grammarlist.Count > 0 Then
                     For j = 0 To grammarlist(I).Grammars.Count - 1
-                        ' oldroot is the per-entry accumulator of word classes joined with "; ".
+                        ' grammarword is the per-entry accumulator of word classes joined with "; ".
                         ' It is reset after each entry.
-                        If oldroot <> grammarlist(I).Grammars.Grammar(j) Then
+                        If grammarword <> grammarlist(I).Grammars.Grammar(j) Then
                             If Trim(grammarlist(I).Grammars.Grammar(j)) <> "" Then
-                                oldroot = oldroot & prestr & grammarlist(I).Grammars.Grammar(j)
+                                grammarword = grammarword & prestr & grammarlist(I).Grammars.Grammar(j)
                                 prestr = "; "
                             End If
                         End If
                     Next j
                     If prewords <> grammarlist(I).Word Then
-                        If oldroot <> "" Then
+                        If grammarword <> "" Then
 
-                            newitem = "<td  height=40>" & "<font size=2 face=" & textfont & ">" & grammarlist(I).Word & "<td>" & "<font size=2 face=" & textfont & "" & " color=red>" & oldroot & "<br>"
+                            newitem = "<td  height=40>" & "<font size=2 face=" & textfont & ">" & grammarlist(I).Word & "<td>" & "<font size=2 face=" & textfont & "" & " color=red>" & grammarword & "<br>"
 
 
                             If Not lstresult.Contains(grammarlist(I).Word) Then
@@ -211,14 +211,14 @@ Public Class Form1
                                 prewords = grammarlist(I).Word
                                 i1 = i1 + 1
                             Else
-                                lstresult.Item(grammarlist(I).Word) = lstresult.Item(grammarlist(I).Word) & "<tr bgcolor=" & lancode(rootcount) & ">" & newitem
+                                lstresult.Item(grammarlist(I).Word) = lstresult.Item(grammarlist(I).Word) & "<tr bgcolor=" & rowcolor(rootcount) & ">" & newitem
                             End If
                         End If
                     End If
                 Else
                 End If
                 prestr = ""
-                oldroot = ""
+                grammarword = ""
 
             Next I
         Else
@@ -234,7 +234,7 @@ Public Class Form1
             Else
                 i2 = 0
             End If
-            strTitle = strTitle & "<tr bgcolor=" & lancode(i2) & ">" & lstresult.Item(root)
+            strTitle = strTitle & "<tr bgcolor=" & rowcolor(i2) & ">" & lstresult.Item(root)
         Next
         count = i1
         strTitle = strTitle & "</table></body></html>"
@@ -257,7 +257,7 @@ Public Class Form1
     ''' </summary>
     Public Sub ShowBYType(ByVal word As String, ByVal type As String, ByVal Typetext As String)
         Dim strRootWord(100), strTitle, newitem, prewords As String
-        Dim I, rootcount As Integer, objlexicon As New LexiconManagement, root As String, lancode() As String = {"-", "-"}
+        Dim I, rootcount As Integer, objlexicon As New LexiconManagement, root As String, rowcolor() As String = {"-", "-"}
         '####################################################################
         '############# Get Words By Type From Database ###################
         '#####################################################################
@@ -269,9 +269,9 @@ Public Class Form1
 
 
         rootcount = 1
-        ReDim lancode(2)
-        lancode(0) = "#f5f5f5"
-        lancode(1) = "#dcdcdc"
+        ReDim rowcolor(2)
+        rowcolor(0) = "#f5f5f5"
+        rowcolor(1) = "#dcdcdc"
 
         ' For any other type, wordroots stays the instance created above and typedesp stays
         ' Nothing.
@@ -291,7 +291,7 @@ Public Class Form1
                 If wordroots.Count > 0 Then
                     If prewords <> wordroots.Word(I) Then
                         ' cnt toggles once per new word and carries into the render loop. With 3
-                        ' words it ends at 1, so the first rendered row gets lancode(0).
+                        ' words it ends at 1, so the first rendered row gets rowcolor(0).
                         If cnt = 0 Then
                             cnt = 1
                         Else
@@ -331,7 +331,7 @@ Public Class Form1
             Else
                 cnt = 0
             End If
-            strTitle = strTitle & "<tr bgcolor=" & lancode(cnt) & " >" & lstresult.Item(root)
+            strTitle = strTitle & "<tr bgcolor=" & rowcolor(cnt) & " >" & lstresult.Item(root)
         Next
         count = i1
         strTitle = strTitle & "</table></body></html>"
@@ -391,7 +391,7 @@ Public Class Form1
             Else
                 ' The three-character warning appears only when nothing was found after the 8 key
                 ' was pressed. Len counts the untrimmed box text.
-                If widecard = True And Len(txtword.Text) < 3 Then
+                If wildcard = True And Len(txtword.Text) < 3 Then
                     MsgBox("Please, Type at list 3 characters.", MsgBoxStyle.Exclamation)
                     ' Stops the Enter key release that follows dismissing the message box from
                     ' starting another search. The next key of any kind re-arms it.
@@ -442,20 +442,20 @@ Public Class Form1
     ''' </summary>
     Public Function DIC_Sorted(ByVal word As String, Optional ByVal SGType As Boolean = True, Optional ByVal SRType As Boolean = True, Optional ByVal Difinition As Boolean = True, Optional ByVal Example As Boolean = True)
         Dim strTitle, newitem As String
-        Dim I, s2, rootcount As Integer, Diffinitionr As String, lancode() As String = {"-", "-"}
+        Dim I, s2, rootcount As Integer, Diffinitionr As String, rowcolor() As String = {"-", "-"}
         Dim objuser As New LexiconUser, wordDictionary As New FennoTro.Dictionary, root, strgrammarword, altspell As String
         Dim lstresult As Hashtable = New Hashtable
-        ReDim lancode(2)
-        lancode(0) = "#f5f5f5"
-        lancode(1) = "#dcdcdc"
+        ReDim rowcolor(2)
+        rowcolor(0) = "#f5f5f5"
+        rowcolor(1) = "#dcdcdc"
 
-        Dim j, cnt As Integer, prestr As String, oldroot As String, preword As String, oldword As String, preword1 As String
+        Dim j, cnt As Integer, prestr As String, grammarseparator As String, preword As String, oldword As String, preword1 As String
         Dim strroots() As String
         '####################################################################
         '############# Get Dictionary From Database ###################
         '#####################################################################
 
-        oldroot = ""
+        grammarseparator = ""
         cnt = 0
         ' count is reset first, so an early return path would still report zero words.
         count = 0
@@ -480,8 +480,8 @@ Public Class Form1
                 For s2 = 0 To wordDictionary(I).Grammars.Count - 1
                     ' Grammar entries are joined with "ឬ ". prestr is empty here. Example: entries
                     ' "a", "b" give "a" and then "aឬ b".
-                    strgrammarword = strgrammarword & oldroot & prestr & wordDictionary(I).Grammars.Grammar(s2)
-                    oldroot = "ឬ "
+                    strgrammarword = strgrammarword & grammarseparator & prestr & wordDictionary(I).Grammars.Grammar(s2)
+                    grammarseparator = "ឬ "
                 Next s2
 
                 ' Each branch passes a field only when its flag is True. All-False is treated the
@@ -563,7 +563,7 @@ n:
                         rootcount = 0
                     End If
 
-                    newitem = lstresult.Item(wordDictionary(I).Word) & "<tr bgcolor=" & lancode(rootcount) & ">" & "<td><font size=2 face=" & textfont & "><b>" & wordDictionary(I).Word & "</b></font>" & "<font color=#006699 size=2 face=" & textfont & "> " & checkaltspell(wordDictionary(I).AltSpell) & "<font color=#996600 size=2 face=" & textfont & "> " & checksound(wordDictionary(I).Sounds.Sound(0)) & "<td valign=top>"
+                    newitem = lstresult.Item(wordDictionary(I).Word) & "<tr bgcolor=" & rowcolor(rootcount) & ">" & "<td><font size=2 face=" & textfont & "><b>" & wordDictionary(I).Word & "</b></font>" & "<font color=#006699 size=2 face=" & textfont & "> " & checkaltspell(wordDictionary(I).AltSpell) & "<font color=#996600 size=2 face=" & textfont & "> " & checksound(wordDictionary(I).Sounds.Sound(0)) & "<td valign=top>"
                     lstresult.Item(wordDictionary(I).Word) = newitem & Diffinitionr
                 End If
 n1:
@@ -575,7 +575,7 @@ n1:
 
                 strgrammarword = ""
                 pgword = ""
-                oldroot = ""
+                grammarseparator = ""
             Next I  ' Lexicon's loop
         End If
 
@@ -596,7 +596,7 @@ n1:
             Else
                 rootcount = 0
             End If
-            strTitle = strTitle & "<tr bgcolor=" & lancode(rootcount) & ">" & lstresult.Item(root)
+            strTitle = strTitle & "<tr bgcolor=" & rowcolor(rootcount) & ">" & lstresult.Item(root)
         Next
         strTitle = strTitle & "</table></body></html>"
         count = cnt
@@ -746,9 +746,9 @@ n1:
             btnSearch_Click(sender, e)
 
         Else
-            ' Any press of the 8 key sets widecard, whether or not Shift is held.
+            ' Any press of the 8 key sets wildcard, whether or not Shift is held.
             If e.KeyCode = Keys.D8 Then
-                widecard = True
+                wildcard = True
             End If
             K_enter = True
         End If

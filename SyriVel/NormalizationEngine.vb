@@ -17,7 +17,7 @@ Public Class NormalizationEngine
             ' every pair.
             initialTerminatorGraph(terminatorFile)
             eng = New Engine
-            ' typeMapp must be filled before isTerminator runs. Types left unmapped read as index
+            ' typeMap must be filled before isTerminator runs. Types left unmapped read as index
             ' 0.
             initializeTypeMapping()
         Catch ex As Exception
@@ -172,10 +172,10 @@ Public Class NormalizationEngine
         End Try
     End Function
 
-    Dim typeMapp(KhmerTypeset.OTHERS) As Byte
+    Dim typeMap(KhmerTypeset.OTHERS) As Byte
     Private Function typeMapping(ByVal type As Byte) As Byte
         Try
-            Return typeMapp(type)
+            Return typeMap(type)
         Catch ex As Exception
             Throw New Exception(ex.Message)
         End Try
@@ -183,20 +183,20 @@ Public Class NormalizationEngine
 
     Private Sub initializeTypeMapping()
         Try
-            typeMapp(KhmerTypeset.CONSONANT) = TerminatorGraphInfo.C
-            typeMapp(KhmerTypeset.CONSONANT_SHIFTER) = TerminatorGraphInfo.CS
-            typeMapp(KhmerTypeset.EAST_SUBSCRIPT) = TerminatorGraphInfo.ESS
-            typeMapp(KhmerTypeset.SOUTH_SUBSCRIPT) = TerminatorGraphInfo.SSS
-            typeMapp(KhmerTypeset.WEST_SUBSCRIPT) = TerminatorGraphInfo.WSS
-            typeMapp(KhmerTypeset.NORTH_VOWEL) = TerminatorGraphInfo.NV
-            typeMapp(KhmerTypeset.SOUTH_VOWEL) = TerminatorGraphInfo.SV
-            typeMapp(KhmerTypeset.EAST_VOWEL) = TerminatorGraphInfo.EV
-            typeMapp(KhmerTypeset.WEST_VOWEL) = TerminatorGraphInfo.WV
-            typeMapp(KhmerTypeset.VARIOUS_SIGN) = TerminatorGraphInfo.VS
+            typeMap(KhmerTypeset.CONSONANT) = TerminatorGraphInfo.C
+            typeMap(KhmerTypeset.CONSONANT_SHIFTER) = TerminatorGraphInfo.CS
+            typeMap(KhmerTypeset.EAST_SUBSCRIPT) = TerminatorGraphInfo.ESS
+            typeMap(KhmerTypeset.SOUTH_SUBSCRIPT) = TerminatorGraphInfo.SSS
+            typeMap(KhmerTypeset.WEST_SUBSCRIPT) = TerminatorGraphInfo.WSS
+            typeMap(KhmerTypeset.NORTH_VOWEL) = TerminatorGraphInfo.NV
+            typeMap(KhmerTypeset.SOUTH_VOWEL) = TerminatorGraphInfo.SV
+            typeMap(KhmerTypeset.EAST_VOWEL) = TerminatorGraphInfo.EV
+            typeMap(KhmerTypeset.WEST_VOWEL) = TerminatorGraphInfo.WV
+            typeMap(KhmerTypeset.VARIOUS_SIGN) = TerminatorGraphInfo.VS
             ' Both of these types share the TERM value, which isTerminator checks before looking
             ' at the graph.
-            typeMapp(KhmerTypeset.INDEPENDENT_SCRIPT) = TerminatorGraphInfo.TERM
-            typeMapp(KhmerTypeset.OTHERS) = TerminatorGraphInfo.TERM
+            typeMap(KhmerTypeset.INDEPENDENT_SCRIPT) = TerminatorGraphInfo.TERM
+            typeMap(KhmerTypeset.OTHERS) = TerminatorGraphInfo.TERM
         Catch ex As Exception
             Throw New Exception(ex.Message)
         End Try
