@@ -1,8 +1,6 @@
 using System;
-using System.Runtime.CompilerServices;
 using System.Runtime.InteropServices;
 using Extensibility;
-using Microsoft.VisualBasic;
 
 namespace KhmerLexicon
 {
@@ -33,10 +31,8 @@ namespace KhmerLexicon
         }
         public void OnConnection(object application, ext_ConnectMode connectMode, object addInInst, ref Array custom)
         {
-            // GetObjectValue boxes a copy if the argument is a boxed value type; for the COM
-            // objects passed here it returns the same reference.
-            applicationObject = RuntimeHelpers.GetObjectValue(application);
-            addInInstance = RuntimeHelpers.GetObjectValue(addInInst);
+            applicationObject = application;
+            addInInstance = addInInst;
         }
     }
 }
