@@ -11,7 +11,7 @@ Public Class CollationEngine
     Protected norEngine As NormalizationEngine
     Protected chounnatRule As GeneralRuleCollation
     Protected generalRule As GeneralRuleCollation
-    Private norArrays As Hashtable
+    Private normalisedStrings As Hashtable
     ''' <summary>
     ''' Shared, so the paths are fixed from the working directory when the first engine is built;
     ''' later directory changes do not move them.
@@ -35,7 +35,7 @@ Public Class CollationEngine
             ' throws.
             chounnatRule = New GeneralRuleCollation(chounnatfile)
             generalRule = New GeneralRuleCollation(generalRulefile)
-            norArrays = New Hashtable()
+            normalisedStrings = New Hashtable()
 
         Catch ex As Exception
             Throw (New Exception(ex.Message))
@@ -206,11 +206,11 @@ Public Class CollationEngine
 #Region " Cache Collation "
     Private Sub getNormalisedStringWithNormalise(ByRef str As String)
         Try
-            If norArrays(str) = Nothing Then
+            If normalisedStrings(str) = Nothing Then
                 str = norEngine.Normalize(str)
-                norArrays(str) = str
+                normalisedStrings(str) = str
             Else
-                str = CStr(norArrays(str))
+                str = CStr(normalisedStrings(str))
             End If
         Catch ex As Exception
             Throw (New Exception(ex.Message))
@@ -223,10 +223,10 @@ Public Class CollationEngine
     ''' </summary>
     Private Function getNormalisedString(ByVal str As String) As String
         Try
-            If norArrays(str) = Nothing Then
-                norArrays(str) = norEngine.Normalize(str)
+            If normalisedStrings(str) = Nothing Then
+                normalisedStrings(str) = norEngine.Normalize(str)
             End If
-            Return CType(norArrays(str), String)
+            Return CType(normalisedStrings(str), String)
         Catch ex As Exception
             Throw (New Exception(ex.Message))
         End Try

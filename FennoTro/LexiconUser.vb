@@ -1501,16 +1501,16 @@ Public Class LexiconUser
         ' Substring(0) is the whole string, and AscW reads only its first character. An empty word
         ' makes AscW throw. Hex writes no leading zeros, so a code point below U+1000 gives fewer
         ' than four digits.
-        Dim ML As String = Hex(AscW(StrWord.Substring(0)))
+        Dim HexCode As String = Hex(AscW(StrWord.Substring(0)))
 
-        If ML = "179A" Or ML = "17AB" Or ML = "17AC" Then
+        If HexCode = "179A" Or HexCode = "17AB" Or HexCode = "17AC" Then
             InitialFileName = "CHR179A.xml"
-        ElseIf ML = "179B" Or ML = "17AD" Or ML = "17AE" Then
+        ElseIf HexCode = "179B" Or HexCode = "17AD" Or HexCode = "17AE" Then
             InitialFileName = "CHR179B.xml"
-        ElseIf ML = "17A2" Or ML = "17A5" Or ML = "17A6" Or ML = "17A7" Or ML = "17A8" Or ML = "17A9" Or ML = "17AA" Or ML = "17AF" Or ML = "17B0" Or ML = "17B1" Or ML = "17B2" Or ML = "17B3" Then
+        ElseIf HexCode = "17A2" Or HexCode = "17A5" Or HexCode = "17A6" Or HexCode = "17A7" Or HexCode = "17A8" Or HexCode = "17A9" Or HexCode = "17AA" Or HexCode = "17AF" Or HexCode = "17B0" Or HexCode = "17B1" Or HexCode = "17B2" Or HexCode = "17B3" Then
             InitialFileName = "CHR17A2.xml"
         Else
-            InitialFileName = "CHR" & ML & ".xml"
+            InitialFileName = "CHR" & HexCode & ".xml"
         End If
         ' The function's own return variable holds the candidate name here, before it is replaced
         ' by the result.

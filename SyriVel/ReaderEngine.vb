@@ -13,7 +13,7 @@ Public Class ReaderEngine
 
         Dim unicode As Integer
         Dim sr As System.IO.StreamReader
-        Dim strType As Byte = 0
+        Dim type As Byte = 0
 
         dico = New DictData
 
@@ -34,10 +34,10 @@ Public Class ReaderEngine
                             ' type digit. For example, "1780 0" gives key &H1780 with type 0. A
                             ' duplicate code throws and the whole load fails.
                             unicode = CInt("&H" & strLine.Substring(0, 4))
-                            strType = CByte("&H" & strLine.Substring(5, 1))
+                            type = CByte("&H" & strLine.Substring(5, 1))
 
                             ' add unicode and BYTE_VALUE to dictionary
-                            dico.Add(unicode, strType)
+                            dico.Add(unicode, type)
 
                         End If
                     End If
