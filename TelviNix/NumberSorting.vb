@@ -54,10 +54,12 @@ Module NumberSorting
 
             While (L <= k)
 
-                While (colEng.collateNumber(strArray(k), strArray(i), format) = CalmeLor.EnumCollation.greater_than)
+                comVal = colEng.collateNumber(strArray(k), strArray(i), format)
+                While (comVal = CalmeLor.EnumCollation.greater_than)
                     k -= 1
+                    comVal = colEng.collateNumber(strArray(k), strArray(i), format)
                 End While
-                If (colEng.collateNumber(strArray(k), strArray(i), format) = CalmeLor.EnumCollation.non_number_present) Then
+                If (comVal = CalmeLor.EnumCollation.non_number_present) Then
                     Throw New Exception("Number sorting is not possible. There are some non-number elements.")
                 End If
 
